@@ -77,7 +77,7 @@ Public Class Regenerator
         End If
 
         ' ripristina lo stato del form
-        CurrentStatus = FormStatusModes.ShowWork
+        CurrentStatus = FormStatusModes.Waiting
     End Sub
 
 #End Region
@@ -460,6 +460,16 @@ Public Class Regenerator
 
 #Region "Destro MN"
 
+    ' Esce dal programma come il pulsante Exit.
+    Private Sub mnuDxExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        btnExit_Click(sender, e)
+    End Sub
+
+    ' Sceglie la cartella principale del gioco, la mostra e ne rilegge gli archivi.
+    Private Sub mnuDxSearchPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If BrowseGamePath(0) AndAlso GetGameVersion() Then Manager.GetFifaFilesList()
+    End Sub
+
     ' Mostra info sul programma.
     Private Sub mnuDxInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDxInfo.Click
 
@@ -467,7 +477,7 @@ Public Class Regenerator
         Dim InfoDlg As New syvoNia.i68InfoForm()
 
         ' Si inizializza in modalita transparent.
-        InfoDlg.InfoMode = syvoNia.i68InfoForm.InfoModes.Transparent
+        InfoDlg.InfoMode = syvoNia.i68InfoForm.InfoModes.Html
         ' E l'help.
         If System.IO.File.Exists(Manager.ResourcesPath & "\Info" & CurrentLanguage & ".htm") = True Then
             ' Se esiste il file della lingua corrente lo mostra.

@@ -31,7 +31,7 @@ Public Class i68FifaForm
 
 #Region "Public vars"
 
-    Public LanguageReader As New INIFile
+    Public Property LanguageReader As New INIFile
     Public PSWorker As New PhotoshopWorker
     Public isAutoloadFailed As Boolean = False
     Public isBarThreadActive As Boolean = False
@@ -582,7 +582,7 @@ Public Class i68FifaForm
         If Not Me.CurrentLanguage = Me.LanguagesCount - 1 Then
             Me.CurrentLanguage += 1
         Else
-            Me.CurrentLanguage = ApplicationLanguages.Ita
+            Me.CurrentLanguage = ApplicationLanguages.Italian
         End If
 
         UpdateLanguageIO()
@@ -642,7 +642,7 @@ Public Class i68FifaForm
 
         ' Setting the language points LanguageReader at its .lng file through the change handler.
         ' Every ReadKey below depends on this.
-        Me.CurrentLanguage = ApplicationLanguages.Ita
+        Me.CurrentLanguage = ApplicationLanguages.Italian
 
         ' Must come before GetGamePath, which is passed GameVersionFor.
         Me.SetCompatibility()
@@ -786,12 +786,18 @@ Public Class i68FifaForm
     ''' Reordering changes which files load.
     ''' </summary>
     Public Enum ApplicationLanguages
-        Ita
-        Ing
-        Chs
-        Cht
-        Isr
-        Spa
+        Italian
+        English
+        ChineseChs
+        ChineseCht
+        Hebrew
+        Spanish
+        Ita = Italian
+        Ing = English
+        Chs = ChineseChs
+        Cht = ChineseCht
+        Isr = Hebrew
+        Spa = Spanish
     End Enum
 
     Public Enum FormStatusModes

@@ -137,6 +137,7 @@ Public Class i68FifaManager
         Fifa10 = 10
         Fifa09 = 9
         Fifa08 = 8
+        FifaManager12 = 1
     End Enum
 
     Private _OS As String

@@ -28,8 +28,8 @@ Public Class i68MsgBox
     Dim _BorderStyle As ButtonBorderStyle
     Dim _BorderSize As Single
 
-    WithEvents lblTitle As i68Label
-    WithEvents lblMessage As i68Label
+    WithEvents lblTitle As i68ShadowLabel
+    WithEvents lblMessage As i68ShadowLabel
     WithEvents txtInput As i68TextBox
     WithEvents txtRange As i68TextBox
     WithEvents OkButton As i68BevelButton
@@ -219,7 +219,7 @@ Public Class i68MsgBox
 
         'Set Controls Properties
         'title label
-        lblTitle = New i68Label
+        lblTitle = New i68ShadowLabel
         With lblTitle
             .Text = title
             .Font = TitleFont
@@ -234,7 +234,7 @@ Public Class i68MsgBox
         End With
 
         'message label
-        lblMessage = New i68Label
+        lblMessage = New i68ShadowLabel
         With lblMessage
             .Text = message
             .Font = MessageFont

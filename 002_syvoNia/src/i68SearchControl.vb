@@ -40,8 +40,8 @@ Public Class i68SearchControl
             If DesignMode Then Me.Refresh()
         End Set
     End Property
-    <ComponentModel.Browsable(True)> _
-    <ComponentModel.EditorBrowsableAttribute(ComponentModel.EditorBrowsableState.Always)> _
+    <System.ComponentModel.Browsable(True)> _
+    <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Always)> _
     Public Overrides Property Text As String
         Get
             Return textbox.Text
