@@ -10,12 +10,22 @@ Public Class INIFile
     Public Property KeyName As String
 
     ''' <summary>
+    ''' FileName with its backslashes read as the system's folder separator, so that relative names
+    ''' such as "PrgData\x.lng" also work where the separator is "/".
+    ''' </summary>
+    Private ReadOnly Property Location As String
+        Get
+            Return FileName.Replace("\"c, Path.DirectorySeparatorChar)
+        End Get
+    End Property
+
+    ''' <summary>
     ''' The value of KeyName in SectionName, or "" when the file, the section or the key is missing.
     ''' </summary>
     Public Function ReadKey() As String
-        If Not File.Exists(FileName) Then Return ""
+        If Not File.Exists(Location) Then Return ""
         Dim inSection As Boolean = False
-        For Each line As String In File.ReadAllLines(FileName)
+        For Each line As String In File.ReadAllLines(Location)
             Dim l As String = line.Trim
             If l.StartsWith("[") Then
                 inSection = String.Equals(l.Trim("["c, "]"c).Trim, SectionName, StringComparison.OrdinalIgnoreCase)
@@ -34,7 +44,7 @@ Public Class INIFile
     ''' </summary>
     Public Sub WriteKey(ByVal Value As String)
         Dim lines As New List(Of String)
-        If File.Exists(FileName) Then lines.AddRange(File.ReadAllLines(FileName))
+        If File.Exists(Location) Then lines.AddRange(File.ReadAllLines(Location))
         Dim sectionStart As Integer = -1
         Dim insertAt As Integer = -1
         For i As Integer = 0 To lines.Count - 1
@@ -49,7 +59,7 @@ Public Class INIFile
                 insertAt = i + 1
                 If l.Contains("=") AndAlso String.Equals(l.Substring(0, l.IndexOf("=")).Trim, KeyName, StringComparison.OrdinalIgnoreCase) Then
                     lines(i) = KeyName & "=" & Value
-                    File.WriteAllLines(FileName, lines)
+                    File.WriteAllLines(Location, lines)
                     Exit Sub
                 End If
             End If
@@ -59,8 +69,8 @@ Public Class INIFile
             insertAt = lines.Count
         End If
         lines.Insert(insertAt, KeyName & "=" & Value)
-        Dim folder As String = Path.GetDirectoryName(FileName)
+        Dim folder As String = Path.GetDirectoryName(Location)
         If folder <> "" AndAlso Not Directory.Exists(folder) Then Directory.CreateDirectory(folder)
-        File.WriteAllLines(FileName, lines)
+        File.WriteAllLines(Location, lines)
     End Sub
 End Class

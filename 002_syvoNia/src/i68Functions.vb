@@ -24,11 +24,11 @@ Public Module i68Functions
     End Function
 
     ''' <summary>
-    ''' Hands the address to the system's default browser.
+    ''' Hands the address to the system's default browser (through xdg-open outside Windows).
     ''' </summary>
     Public Sub ShowWebPage(ByVal Url As String)
         Try
-            Process.Start(Url)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then Process.Start(Url) Else Process.Start("xdg-open", Url)
         Catch ex As Exception
         End Try
     End Sub
