@@ -30,6 +30,7 @@ Partial Class i68SearchControl
         'textbox
         '
         Me.textbox.Font = New System.Drawing.Font("Arial Narrow", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.textbox.ForeColor = System.Drawing.SystemColors.WindowText
         Me.textbox.Location = New System.Drawing.Point(0, 0)
         Me.textbox.Name = "textbox"
         Me.textbox.Size = New System.Drawing.Size(175, 22)

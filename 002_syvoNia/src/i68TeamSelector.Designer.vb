@@ -79,6 +79,7 @@ Partial Class i68TeamSelector
         '
         Me.teamBox.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.teamBox.FormattingEnabled = True
+        Me.teamBox.ForeColor = System.Drawing.SystemColors.WindowText
         Me.teamBox.ItemHeight = 14
         Me.teamBox.Location = New System.Drawing.Point(12, 35)
         Me.teamBox.Name = "teamBox"
