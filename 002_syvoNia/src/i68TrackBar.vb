@@ -11,6 +11,7 @@ Public Class i68TrackBar
     Private isDragging As Boolean
 
     Sub New()
+        AutoSize = False
         SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, True)
     End Sub
 
