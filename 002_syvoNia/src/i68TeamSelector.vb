@@ -423,8 +423,8 @@ Public Class i68TeamSelector
     Private Sub teambox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles teamBox.SelectedIndexChanged
         ' Row 0 of teamBox is the "None" entry when TeamNoneAllowed is set, so list rows sit one
         ' past their TeamList index. Both branches rely on ShowList having been run with the same
-        ' TeamNoneAllowed value.
-        If teamBox.Items.Count > 0 Then
+        ' TeamNoneAllowed value. A cleared selection (SelectTeam of an unknown team) raises nothing.
+        If teamBox.Items.Count > 0 And teamBox.SelectedIndex >= 0 Then
             If TeamNoneAllowed Then
                 If teamBox.SelectedIndex = 0 Then
                     ' The "None" row has no entry in TeamList, so a new FifaTeam is made here
