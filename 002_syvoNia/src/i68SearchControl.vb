@@ -108,6 +108,8 @@ Public Class i68SearchControl
 
     Public Sub CustomizeLayout()
         errorbutton.Visible = False
+        ' The error button covers the close button when shown.
+        errorbutton.BringToFront()
     End Sub
     ''' <summary>
     ''' Finds the first item at or after ItemFoundIndex whose text contains the search text,
