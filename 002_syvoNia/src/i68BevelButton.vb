@@ -51,9 +51,11 @@ Public Class i68BevelButton
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
-        If Not Enabled AndAlso DisabledMode = DisabledModes.ForecolorOnly Then
+        ' The text is drawn here while enabled too: Mono leaves it out of a button as low as the bar's
+        ' LOG button.
+        If Enabled OrElse DisabledMode = DisabledModes.ForecolorOnly Then
             e.Graphics.Clear(BackColor)
-            TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, ControlPaint.Dark(ForeColor, 0.3),
+            TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, If(Enabled, ForeColor, ControlPaint.Dark(ForeColor, 0.3)),
                                   TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
         End If
         ControlPaint.DrawBorder(e.Graphics, ClientRectangle, BorderColor, CInt(BorderSize), BorderStyle,
