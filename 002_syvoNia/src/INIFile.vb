@@ -15,7 +15,7 @@ Public Class INIFile
     ''' </summary>
     Private ReadOnly Property Location As String
         Get
-            Return FileName.Replace("\"c, Path.DirectorySeparatorChar)
+            Return If(FileName, "").Replace("\"c, Path.DirectorySeparatorChar)
         End Get
     End Property
 
