@@ -1743,7 +1743,7 @@ Public Class i68FifaForm
                         Manager.ShowAlertMessage(79, "fifa_ng_db.db")
                         Exit Sub
                     End If
-                    If Not Manager.ExtractDBFile11(Manager.DatabaseFileName) Then
+                    If Not Manager.ExtractDBFile11(Manager.DatabaseXMLFileName) Then
                         Manager.ShowAlertMessage(79, "fifa_ng_db-meta.xml")
                         Exit Sub
                     End If
@@ -1753,7 +1753,7 @@ Public Class i68FifaForm
                         Manager.ShowAlertMessage(79, "fifa_ng_db.db")
                         Exit Sub
                     End If
-                    If Not Manager.InstallDBFile(Manager.DatabaseFileName) Then
+                    If Not Manager.InstallDBFile(Manager.DatabaseXMLFileName) Then
                         Manager.ShowAlertMessage(79, "fifa_ng_db-meta.xml")
                         Exit Sub
                     End If

@@ -296,7 +296,7 @@ Public Class i68FifaManager
             BigFSWorker.CurrentArchive = "data" & BigFileID.ToString & ".big"
             BigFSWorker.WorkingFile = FileName.Replace("\", "/")
 
-            If IO.File.Exists(GamePath & "\Game\" & BigFSWorker.CurrentArchive & ".big") Then
+            If IO.File.Exists(GamePath & "\Game\" & BigFSWorker.CurrentArchive) Then
                 BigFSWorker.RemoveBHReference()
             End If
 
@@ -337,7 +337,7 @@ Public Class i68FifaManager
             FifaFSWorker.ProgramPath = ResourcesPath
             FifaFSWorker.FifaPath = GamePath
             FifaFSWorker.WorkingPath = GamePath
-            FifaFSWorker.CurrentArchive = "data0.big"
+            FifaFSWorker.CurrentArchive = "data0"
             ' WorkingFile is the path inside the archive, with forward slashes. Only the file name
             ' of FifaFileName is kept, so the db must sit directly in data/db.
             FifaFSWorker.WorkingFile = "data/db/" & IO.Path.GetFileName(FifaFileName)
