@@ -392,7 +392,7 @@ Public Class i68FifaManager
     ''' <summary>
     ''' FifaFileName is normalised to lower case with forward slashes. The same string is then used
     ''' as the path inside the archive, as the output path, and in File.Exists, so it is resolved
-    ''' against the current directory.
+    ''' against the current directory; the tool, which runs in ResourcesPath, is given it in full.
     ''' </summary>
     Public Function ExtractFifaFilefromDataBigFiles(FifaFileName As String, BigFileNumber As Integer) As Boolean
 
@@ -411,11 +411,11 @@ Public Class i68FifaManager
             FifaFSWorker.WorkingFile = FifaFileName
 
             If IO.File.Exists(GamePath & "\game\" & FifaFSWorker.CurrentArchive & ".big") Then
-                FifaFSWorker.ExtractFileAs(FifaFileName)
+                FifaFSWorker.ExtractFileAs(IO.Path.GetFullPath(FifaFileName))
 
                 If IO.File.Exists(FifaFileName) Then
 
-                    FifaFSWorker.DecompressFile(FifaFileName)
+                    FifaFSWorker.DecompressFile(IO.Path.GetFullPath(FifaFileName))
 
                 Else
                     Return False
