@@ -116,6 +116,17 @@ Public Class ArchiveTests
     End Sub
 
     <Fact>
+    Public Sub TheFifa12DatabaseIsExtractedAndUnpackedByQuickBMS()
+        Dim game As String = Setup("data/db/fifa_ng_db.db")
+        M.GameVersionOn = i68FifaManager.GameVersions.Fifa12
+        Directory.CreateDirectory(game & "\Game\data\db")
+
+        Assert.True(M.ExtractDBFile11(game & "\Game\data\db\fifa_ng_db.db"))
+
+        Assert.Equal("in data/db/fifa_ng_db.db", File.ReadAllText(game & "\Game\data\db\fifa_ng_db.db"))
+    End Sub
+
+    <Fact>
     Public Sub PatchesAreInstalledAndUninstalled()
         Dim game As String = Setup("data/cfg/x.ini", "data/kit/k.rx3")
         Directory.CreateDirectory(game & "\Game\data\cfg")
