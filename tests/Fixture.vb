@@ -15,6 +15,13 @@ Friend Module Fixture
     End Function
 
     ''' <summary>
+    ''' A folder whose name holds no digit, as a game folder chosen by a user may be.
+    ''' </summary>
+    Function NewFolderWithoutNumber() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), New String(Guid.NewGuid.ToString("N").Select(Function(c) If(Char.IsDigit(c), ChrW(AscW(c) + 49), c)).ToArray()))).FullName
+    End Function
+
+    ''' <summary>
     ''' A game folder with Game\ and the link game -> Game the code's two spellings need.
     ''' </summary>
     Function NewGame() As String

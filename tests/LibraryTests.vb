@@ -21,6 +21,21 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
+    Public Sub AGameFoundInAFolderWithoutANumberIsShown()
+        Dim game As String = NewFolderWithoutNumber()
+        Dim manager As i68FifaManager = i68FifaForm.Manager
+        manager.GameVersionFor = i68FifaManager.GameVersions.Fifa12
+        manager.GameVersionOn = i68FifaManager.GameVersions.Fifa12
+        manager.IsGameVersionStrict = True
+        manager.GamePath = game
+        Using form As New i68FifaForm
+            Assert.True(form.GetGameVersion())
+            Assert.EndsWith(vbCrLf & game, form.MainLabelText)
+        End Using
+        Directory.Delete(game)
+    End Sub
+
+    <Fact>
     Public Sub KitPositionBlocksAreReadAndWrittenBackBigEndian()
         Dim bytes(&H460) As Byte
         ' ShirtCrest block: left 1, top 2, right 300, bottom -4, stored big-endian.

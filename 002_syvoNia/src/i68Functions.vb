@@ -34,13 +34,15 @@ Public Module i68Functions
     End Sub
 
     ''' <summary>
-    ''' The whole numbers in the text, in order: "D:\Games2015\FIFA 12" gives 2015 and 12.
+    ''' The whole numbers in the text, in order: "D:\Games2015\FIFA 12" gives 2015 and 12. A text
+    ''' without a number gives 0, so the first item is always there.
     ''' </summary>
     Public Function FindNumbersintheString(ByVal Text As String) As List(Of Integer)
         Dim numbers As New List(Of Integer)
         For Each m As Match In Regex.Matches(Text, "\d+")
             numbers.Add(CInt(Left(m.Value, 9)))
         Next
+        If numbers.Count = 0 Then numbers.Add(0)
         Return numbers
     End Function
 
