@@ -50,10 +50,11 @@ Public Class RegeneratorTests
         Manager.ServicePath = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "service" & Guid.NewGuid.ToString("N"))).FullName
     End Sub
 
-    Private Sub AddToArchive(ByVal Archive As String, ByVal Name As String)
-        Dim loose As String = GameFolder & "\Game\" & Name.Replace("/", "\")
+    Private Sub AddToArchive(ByVal Archive As String, ByVal Name As String, Optional ByVal Folder As String = Nothing)
+        If Folder Is Nothing Then Folder = GameFolder
+        Dim loose As String = Folder & "\Game\" & Name.Replace("/", "\")
         File.WriteAllText(loose, Name)
-        Dim worker As New FifaFSWorker With {.FifaPath = GameFolder, .CurrentArchive = Archive, .WorkingFile = Name, .ProgramPath = ""}
+        Dim worker As New FifaFSWorker With {.FifaPath = Folder, .CurrentArchive = Archive, .WorkingFile = Name, .ProgramPath = ""}
         worker.ImportFile(loose, False)
     End Sub
 
@@ -121,6 +122,62 @@ Public Class RegeneratorTests
         Go(2)
 
         Assert.Equal({"data/sceneassets/kit/kit_3_0_0.rx3", "data/db/table.txt"}, Index("data0"))
+    End Sub
+
+    ''' <summary>
+    ''' Opens "Set main Game folder" and, in its folder dialog (Mono's, whose tree knows the dialog),
+    ''' selects the folder and presses OK.
+    ''' </summary>
+    Private Sub ChooseGameFolder(ByVal Folder As String)
+        Using answer As New Timer With {.Interval = 100}
+            AddHandler answer.Tick, Sub()
+                                        For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Controls.OfType(Of TreeView).Any).ToList()
+                                            answer.Stop()
+                                            Dim tree As TreeView = dialog.Controls.OfType(Of TreeView).First
+                                            Dim browser As FolderBrowserDialog = tree.GetType().GetField("parentDialog", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(tree)
+                                            browser.SelectedPath = Folder
+                                            dialog.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                                        Next
+                                    End Sub
+            answer.Start()
+            CType(Member("mnuDxGameFolder"), ToolStripMenuItem).PerformClick()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnotherGameFolderWithoutANumberIsShownListedAndReadyForGo()
+        Dim second As String = NewFolderWithoutNumber()
+        Directory.CreateDirectory(second & "\Game\data\sceneassets\kit")
+        File.WriteAllText(second & "\Game\fifa.exe", "")
+        Process.Start("ln", "-s Game """ & second & "/game""").WaitForExit()
+        AddToArchive("data0", "data/sceneassets/kit/kit_5_0_0.rx3", second)
+        Go(1)
+        Assert.False(Regen.btnGo.Enabled)
+        Try
+            ChooseGameFolder(second)
+
+            Assert.Equal(second, Manager.GamePath)
+            Assert.EndsWith(second, Regen.MainLabelText)
+            Assert.Contains("data/sceneassets/kit/kit_5_0_0.rx3;", File.ReadAllText(Manager.ServicePath & "\data0.txt"))
+            Assert.True(Regen.btnGo.Enabled)
+            Regen.btnGo_Click(Nothing, EventArgs.Empty)
+            Assert.Equal({"data/sceneassets/kit/kit_5_0_0.rx3"}, File.ReadAllLines(second & "\Game\data0.bh").Select(Function(l) l.Split(";"c)(0)))
+        Finally
+            Directory.Delete(second, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheMainLabelShowsEachLineWithTheStatusUnderIt()
+        Regen.GetGameVersion()
+        Dim lines As Size = TextRenderer.MeasureText(Regen.lblMain.Text, Regen.lblMain.Font, New Size(Regen.lblMain.Width, Integer.MaxValue), TextFormatFlags.WordBreak)
+        Assert.Equal(3, Regen.lblMain.Text.Split(vbLf).Length)
+        Assert.True(Regen.lblMain.Height >= lines.Height)
+        Assert.Equal(Regen.lblMain.Bottom, Regen.lblStatus.Top)
+
+        Regen.MainLabelText = "Operation completed."
+        Assert.True(Regen.lblMain.Height < lines.Height)
+        Assert.Equal(Regen.lblMain.Bottom, Regen.lblStatus.Top)
     End Sub
 
     <Fact>

@@ -465,9 +465,11 @@ Public Class Regenerator
         btnExit_Click(sender, e)
     End Sub
 
-    ' Sceglie la cartella principale del gioco, la mostra e ne rilegge gli archivi.
+    ' Sceglie la cartella principale del gioco, la mostra e ne rilegge gli archivi; GO torna attivo
+    ' per la nuova cartella.
     Private Sub mnuDxSearchPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If BrowseGamePath(0) AndAlso GetGameVersion() Then Manager.GetFifaFilesList()
+        SetControls()
     End Sub
 
     ' Mostra info sul programma.
