@@ -109,6 +109,7 @@ Partial Class i68FifaForm
         '
         'lblMain
         '
+        Me.lblMain.AutoSize = True
         Me.lblMain.BackColor = System.Drawing.Color.Transparent
         Me.lblMain.FlashingInterval = 250
         Me.lblMain.Font = New System.Drawing.Font("Verdana", 15.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

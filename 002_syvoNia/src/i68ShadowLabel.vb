@@ -8,6 +8,15 @@ Public Class i68ShadowLabel
     Property ShadowColor As Color = Color.Black
     Property ShadowOffsets As Point = New Point(2, 2)
 
+    ''' <summary>
+    ''' With AutoSize on, the label keeps its width and takes the height of its wrapped lines and
+    ''' their shadow, so a control placed under it can follow its Height.
+    ''' </summary>
+    Public Overrides Function GetPreferredSize(ByVal proposedSize As Size) As Size
+        If Not AutoSize Then Return MyBase.GetPreferredSize(proposedSize)
+        Return New Size(Width, TextRenderer.MeasureText(Text, Font, New Size(Width, Integer.MaxValue), TextFormatFlags.WordBreak).Height + ShadowOffsets.Y)
+    End Function
+
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         Dim flags As TextFormatFlags = TextFormatFlags.WordBreak
         Select Case TextAlign
