@@ -555,11 +555,11 @@ Public Class i68FifaManager
                     If Not IsNothing(FileList)
                         For Each FilePathAndName As String In FileList
 
-                            FileName = FilePathAndName.Replace("/", "\")
+                            FileFolder = FilePathAndName.Replace("/", "\")
 
-                            FileName = Split(FileName, ";")(0)
+                            FileFolder = Split(FileFolder, ";")(0)
 
-                            BigFolders.Add(FileName)
+                            BigFolders.Add(FileFolder)
 
                         Next
 
@@ -1179,7 +1179,7 @@ Public Class i68FifaManager
 
         End Try
 
-        If Teams.Count > 0 Then
+        If KitList.Count > 0 Then
             Return True
         Else
             Return False
