@@ -246,25 +246,25 @@ Public Class FifaKit
         Try
             ' Offset must be set before each Load, because ReadData seeks to it. RX3File must
             ' already hold a read stream, so Load runs first. A failure stops the remaining
-            ' blocks, while earlier ones keep their new values.
+            ' blocks and gives False, while earlier ones keep their new values.
             ShirtCrestPosition.Offset = KitObjectsOffsets.ShirtCrest
-            ShirtCrestPosition.Load(RX3File.DataStream)
+            If Not ShirtCrestPosition.Load(RX3File.DataStream) Then Return False
             ShortCrestPosition.Offset = KitObjectsOffsets.ShortCrest
-            ShortCrestPosition.Load(RX3File.DataStream)
+            If Not ShortCrestPosition.Load(RX3File.DataStream) Then Return False
 
             ShirtNamePosition.Offset = KitObjectsOffsets.ShirtName
-            ShirtNamePosition.Load(RX3File.DataStream)
+            If Not ShirtNamePosition.Load(RX3File.DataStream) Then Return False
             ShirtBackNumberPosition.Offset = KitObjectsOffsets.ShirtBackNumber
-            ShirtBackNumberPosition.Load(RX3File.DataStream)
+            If Not ShirtBackNumberPosition.Load(RX3File.DataStream) Then Return False
             ShirtFrontNumberPosition.Offset = KitObjectsOffsets.ShirtFrontNumber
-            ShirtFrontNumberPosition.Load(RX3File.DataStream)
+            If Not ShirtFrontNumberPosition.Load(RX3File.DataStream) Then Return False
             ShortNumberPosition.Offset = KitObjectsOffsets.ShortNumber
-            ShortNumberPosition.Load(RX3File.DataStream)
+            If Not ShortNumberPosition.Load(RX3File.DataStream) Then Return False
 
             RoundedShirtNameCenterPosition.Offset = KitObjectsOffsets.RoundedShirtNameCenter
-            RoundedShirtNameCenterPosition.Load(RX3File.DataStream)
+            If Not RoundedShirtNameCenterPosition.Load(RX3File.DataStream) Then Return False
             RoundedShirtNameTangentPosition.Offset = KitObjectsOffsets.RoundedShirtNameTangent
-            RoundedShirtNameTangentPosition.Load(RX3File.DataStream)
+            If Not RoundedShirtNameTangentPosition.Load(RX3File.DataStream) Then Return False
         Catch ex As Exception
             Return False
         End Try

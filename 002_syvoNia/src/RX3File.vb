@@ -7,11 +7,11 @@ Public Class RX3File
     Public Property DataStream As IO.MemoryStream
 
     ''' <summary>
-    ''' Reads the whole file into DataStream; a missing file throws.
+    ''' Reads the whole file into DataStream; a missing file throws and leaves DataStream as it was.
     ''' </summary>
     Public Sub Read()
-        DataStream = New IO.MemoryStream()
         Dim bytes As Byte() = IO.File.ReadAllBytes(FileName)
+        DataStream = New IO.MemoryStream()
         DataStream.Write(bytes, 0, bytes.Length)
         DataStream.Position = 0
     End Sub
