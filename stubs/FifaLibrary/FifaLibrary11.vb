@@ -1,12 +1,24 @@
 ' Stand-in for the outside FIFA modding library of the 2011 generation (FifaLibrary11), written
-' from syvoNia's calls only. The file table reads the archives (EA BIG layout) of GameDir\Game;
-' compressed entries use the "CMP1" + length + deflate form of the fifafs-win stand-in; team logos
-' are kept as PNG files under GameDir\Game\data\ui\imgassets.
+' from syvoNia's calls only. It finds the game folder as the game's installer registers it (GameDir);
+' the file table reads the archives (EA BIG layout) of GameDir\Game; compressed entries use the
+' "CMP1" + length + deflate form of the fifafs-win stand-in; team logos are kept as PNG files under
+' GameDir\Game\data\ui\imgassets.
 Namespace FifaLibrary11
 
     Public Class FifaEnvironment
-        Public Shared Property GameDir As String
         Public Shared Property FifaFat As FifaFat
+
+        ''' <summary>
+        ''' The value Install Dir of HKEY_LOCAL_MACHINE\SOFTWARE\EA SPORTS\FIFA 11, or of its
+        ''' WOW6432NODE twin; Nothing when the game is not registered.
+        ''' </summary>
+        Friend Shared Function GameDir() As String
+            For Each key As String In {"SOFTWARE\EA SPORTS\FIFA 11", "SOFTWARE\WOW6432NODE\EA SPORTS\FIFA 11"}
+                Dim folder As Object = Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\" & key, "Install Dir", Nothing)
+                If folder IsNot Nothing Then Return folder.ToString
+            Next
+            Return Nothing
+        End Function
 
         Public Shared Function Initialize() As Boolean
             FifaFat = New FifaFat()
@@ -18,8 +30,9 @@ Namespace FifaLibrary11
         ''' </summary>
         Public Shared Function OpenFat() As Boolean
             If FifaFat Is Nothing Then Return False
-            If GameDir <> "" AndAlso IO.Directory.Exists(IO.Path.Combine(GameDir, "Game")) Then
-                For Each big As String In IO.Directory.GetFiles(IO.Path.Combine(GameDir, "Game"), "*.big")
+            Dim folder As String = GameDir()
+            If folder <> "" AndAlso IO.Directory.Exists(IO.Path.Combine(folder, "Game")) Then
+                For Each big As String In IO.Directory.GetFiles(IO.Path.Combine(folder, "Game"), "*.big")
                     FifaFat.AddArchive(big)
                 Next
             End If
@@ -119,7 +132,7 @@ Namespace FifaLibrary11
         End Sub
 
         Private Function LogoFile(ByVal Kind As String) As String
-            Return IO.Path.Combine(If(FifaEnvironment.GameDir, ""), "Game", "data", "ui", "imgassets", Kind, Kind & ID.ToString & ".png")
+            Return IO.Path.Combine(If(FifaEnvironment.GameDir(), ""), "Game", "data", "ui", "imgassets", Kind, Kind & ID.ToString & ".png")
         End Function
 
         Private Function ReadLogo(ByVal Kind As String) As Bitmap
