@@ -83,6 +83,13 @@ Public Class ArchiveTests
         File.Delete(game & "\Game\data1.bh")
         fs.ExecuteWork()
         Assert.Equal("data/b.txt", Names(game & "\Game\data1.bh"))
+        fs.CurrentArchive = "data2"
+        fs.CreateBigFile()
+        File.Delete(game & "\Game\data1.bh")
+        File.WriteAllLines(Path.Combine(work, "script.txt"), {"-makebh ""data1""", "", "-makebh data2.big"})
+        Assert.True(fs.ExecuteScript(Path.Combine(work, "script.txt"), game & "\Game"))
+        Assert.Equal("data/b.txt", Names(game & "\Game\data1.bh"))
+        Assert.Equal("", Names(game & "\Game\data2.bh"))
     End Sub
 
     <Fact>
@@ -156,10 +163,11 @@ Public Class ArchiveTests
     Public Sub EnvironmentsOpenOnBothLibraryGenerations()
         Dim game As String = Setup("data/sceneassets/kit/kit_1.big")
         File.WriteAllText(game & "\loose.big", "loose")
-        FifaLibrary11.FifaEnvironment.GameDir = game
         Dim program As New i68FifaForm With {.NeedRinaldo = True}
 
-        program.OpenRinaldoEnvironment()
+        Using New RegisteredGame(game)
+            program.OpenRinaldoEnvironment()
+        End Using
         Assert.True(M.CreateAssetBigFile("data/sceneassets/kit/kit_1.big", ""))
         Assert.True(M.CreateAssetBigFile("data/none.big", game & "\loose.big"))
         Assert.False(M.CreateAssetBigFile("data/none.big", game & "\Game\none.big"))

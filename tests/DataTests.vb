@@ -222,7 +222,6 @@ Public Class DataTests
     Public Sub KitsAreListedReadFromTheDatabaseAndWrittenBack()
         i68FifaManager.Database = Db()
         M.Teams.Clear()
-        M.Teams.Add(New FifaTeam With {.ID = 241})
         Dim kits As New List(Of FifaKit)
 
         Assert.True(M.LoadKitListfromDBTable(kits))
@@ -239,21 +238,24 @@ Public Class DataTests
 
     <Fact>
     Public Sub LogosAreSetAndReadBack()
-        FifaLibrary11.FifaEnvironment.GameDir = NewGame()
-        Dim team As New FifaTeam With {.ID = 241}
-        Using logo As New Bitmap(64, 32)
-            logo.SetPixel(3, 4, Color.Red)
-            Assert.True(team.SetLargeLogo(logo))
-            Assert.True(team.SetSmallLogo(New Bitmap(16, 8)))
-        End Using
+        Dim game As String = NewGame()
+        Using New RegisteredGame(game)
+            Dim team As New FifaTeam With {.ID = 241}
+            Using logo As New Bitmap(64, 32)
+                logo.SetPixel(3, 4, Color.Red)
+                Assert.True(team.SetLargeLogo(logo))
+                Assert.True(team.SetSmallLogo(New Bitmap(16, 8)))
+            End Using
+            Assert.Equal(2, Directory.GetFiles(game & "\Game", "*.png", SearchOption.AllDirectories).Length)
 
-        Dim large As Bitmap = team.GetLargeLogo()
-        Assert.Equal(New Size(64, 32), large.Size)
-        Assert.Equal(Color.Red.ToArgb, large.GetPixel(3, 4).ToArgb)
-        Assert.Equal(New Size(16, 8), team.GetSmallLogo().Size)
-        Assert.Null(New FifaTeam With {.ID = 44}.GetLargeLogo())
-        Assert.Null(team.GetCrest())
-        Assert.False(team.SetLargeLogo(Nothing))
+            Dim large As Bitmap = team.GetLargeLogo()
+            Assert.Equal(New Size(64, 32), large.Size)
+            Assert.Equal(Color.Red.ToArgb, large.GetPixel(3, 4).ToArgb)
+            Assert.Equal(New Size(16, 8), team.GetSmallLogo().Size)
+            Assert.Null(New FifaTeam With {.ID = 44}.GetLargeLogo())
+            Assert.Null(team.GetCrest())
+            Assert.False(team.SetLargeLogo(Nothing))
+        End Using
     End Sub
 
 End Class

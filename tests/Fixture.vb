@@ -144,6 +144,26 @@ Friend Module Fixture
     End Function
 
     ''' <summary>
+    ''' The game folder registered as the game's installer does (Install Dir under
+    ''' HKEY_LOCAL_MACHINE\SOFTWARE\EA SPORTS\FIFA 11), where the FIFA 11 library finds it;
+    ''' Dispose removes the key.
+    ''' </summary>
+    Class RegisteredGame
+        Implements IDisposable
+        Private Const Key As String = "SOFTWARE\EA SPORTS\FIFA 11"
+
+        Sub New(ByVal Folder As String)
+            Using k As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(Key)
+                k.SetValue("Install Dir", Folder)
+            End Using
+        End Sub
+
+        Sub Dispose() Implements IDisposable.Dispose
+            Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(Key)
+        End Sub
+    End Class
+
+    ''' <summary>
     ''' A program of the family whose start opens the database only.
     ''' </summary>
     Class DbProgram

@@ -7,16 +7,17 @@ Public Class LibraryTests
     Public Sub FindFifaFileMapsEachListingToItsArchive()
         Dim folder As String = Path.Combine(Path.GetTempPath(), "listings" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(folder)
-        File.WriteAllLines(Path.Combine(folder, "data0.txt"), {"data/db/fifa_ng_db.db;96;2"})
+        File.WriteAllLines(Path.Combine(folder, "data0.txt"), {"data/db/fifa_ng_db.db;96;2", "data/sceneassets/kit/kit_2_0_0.rx3;98;7"})
         File.WriteAllLines(Path.Combine(folder, "data3.txt"), {"data/sceneassets/kit/kit_1_0_0.rx3;100;7"})
         File.WriteAllLines(Path.Combine(folder, "2dheads1.txt"), {"data/ui/imgassets/heads/p1.dds;100;7"})
         File.WriteAllLines(Path.Combine(folder, "cards0.txt"), {"data/ui/cards/c1.dds;100;7"})
-        Dim manager As New i68FifaManager With {.ServicePath = folder}
+        Dim manager As New i68FifaManager With {.ServicePath = folder, .LastBigFileID = 3}
 
         Assert.Equal("data3.big", manager.FindFifaFile("Data\SceneAssets\Kit\kit_1_0_0.rx3"))
         Assert.Equal("data\ui\imgassets\heads\2dheads1.big", manager.FindFifaFile("data\ui\imgassets\heads\p1.dds"))
         Assert.Equal("dlc\dlc_CardsDLL\dlc\cards0.big", manager.FindFifaFile("data\ui\cards\c1.dds"))
         Assert.Null(manager.FindFifaFile("data\sceneassets\kit\kit_9_0_0.rx3"))
+        Assert.Equal({"data\sceneassets\kit\kit_1_0_0.rx3", "data\sceneassets\kit\kit_2_0_0.rx3"}, manager.FindFifaFileFolders("data\sceneassets\kit\").Cast(Of String))
         Directory.Delete(folder, True)
     End Sub
 
@@ -68,6 +69,7 @@ Public Class LibraryTests
     Public Sub KitLoadOfAMissingFileFails()
         Dim kit As New FifaKit With {.FileName = Path.Combine(Path.GetTempPath(), "missing.rx3")}
         Assert.False(kit.Load())
+        Assert.False(kit.LoadRX3Values())
     End Sub
 
 End Class
