@@ -67,7 +67,8 @@ Public Class ArchiveTests
         Assert.Equal("beta", File.ReadAllText(work & "\b.txt"))
         fs.ExtractFileAs(game & "\Game\data1.big", work & "\b3.txt")
         Assert.True(File.Exists(work & "\b3.txt"))
-        fs.WorkingFile = "a.txt"
+        ' The in-archive path: the copy under WorkingPath is compressed.
+        fs.WorkingFile = "data/a.txt"
         fs.CompressFile()
         Assert.Equal("CMP1", File.ReadAllText(work & "\a.txt").Substring(0, 4))
 

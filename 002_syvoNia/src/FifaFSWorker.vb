@@ -21,9 +21,9 @@ Public Class FifaFSWorker
             Dim argument As String = ""
             Dim archiveName As String = FifaPath & "\Game\" & CurrentArchive & ".big"
             Dim inputfile As String = WorkingFile
-            ' WorkingFile is appended whole here, folder part included. DecompressFile and
-            ' ExtractFile use only its file name.
-            Dim outputfile As String = WorkingPath & "\" & WorkingFile
+            ' As in ExtractFile and DecompressFile, only the file name part of WorkingFile is
+            ' used, so this compresses the copy extracted under WorkingPath.
+            Dim outputfile As String = WorkingPath & "\" & IO.Path.GetFileName(WorkingFile)
 
             argument = "-compress "
             ' Each path is wrapped in double quotes so that paths with spaces stay one argument.
