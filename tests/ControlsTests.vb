@@ -18,6 +18,17 @@ Public Class ControlsTests
         GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
     End Sub
 
+    ''' <summary>
+    ''' Handles this thread's messages for a while, as a program's window does.
+    ''' </summary>
+    Private Shared Sub Pump(ByVal Milliseconds As Integer)
+        Dim until As Date = Date.Now.AddMilliseconds(Milliseconds)
+        While Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
     Private Shared Function Teams() As List(Of FifaTeam)
         Return New List(Of FifaTeam) From {New FifaTeam With {.ID = 1, .MainName = "Aurora FC"},
             New FifaTeam With {.ID = 2, .MainName = "Borgo United"}, New FifaTeam With {.ID = 3, .MainName = "Castel Rovere"}}
@@ -153,15 +164,34 @@ Public Class ControlsTests
         Dim logs As Integer
         AddHandler bar.LogButtonClick, Sub(s, e) logs += 1
         Dim form As Form = Host(bar)
+        ' The bar steps from its floor to its cap, and only on the thread that made it.
+        Dim ui As Integer = Threading.Thread.CurrentThread.ManagedThreadId
+        Dim painters As New HashSet(Of Integer)
+        AddHandler Find(Of ProgressBar)(bar, "bar").Invalidated, Sub() painters.Add(Threading.Thread.CurrentThread.ManagedThreadId)
         bar.StepMaximum = 40
+        bar.StepMinimum = 20
         bar.EnableAutoIncrement()
-        Threading.Thread.Sleep(1500)
+        Pump(1500)
         Assert.Equal(40, bar.Value)
+        Assert.Equal({ui}, painters)
         bar.DisableAutoIncrement()
         Assert.Equal(0, bar.Value)
         Assert.Equal(100, bar.StepMaximum)
         Find(Of i68BevelButton)(bar, "button").PerformClick()
         Assert.Equal(1, logs)
+
+        ' A flashing label is toggled on the thread that made it and stays shown once stopped.
+        Dim label As New i68ActiveLabel With {.FlashingInterval = 50}
+        form.Controls.Add(label)
+        Dim togglers As New List(Of Integer)
+        AddHandler label.VisibleChanged, Sub() togglers.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+        label.EnableFlashing()
+        Pump(500)
+        label.DisableFlashing()
+        Pump(200)
+        Assert.True(label.Visible)
+        Assert.NotEmpty(togglers)
+        Assert.All(togglers, Sub(id) Assert.Equal(ui, id))
 
         Dim button As New i68BevelButton With {.BackColor = Color.SlateGray, .HoverColor = Color.Goldenrod}
         form.Controls.Add(button)
@@ -172,10 +202,21 @@ Public Class ControlsTests
         Assert.False(button.Enabled)
 
         Dim box As New i68TextBox
+        form.Controls.Add(box)
         box.BorderMode = i68TextBox.BorderStyles.FixedBold
         Assert.Equal(BorderStyle.None, box.BorderStyle)
         box.BorderMode = i68TextBox.BorderStyles.Fixed3D
         Assert.Equal(BorderStyle.Fixed3D, box.BorderStyle)
+        box.BorderMode = i68TextBox.BorderStyles.FixedEnlarged
+        Assert.Equal(BorderStyle.None, box.BorderStyle)
+        ' Windows sends WM_ENABLE (10) at each change of Enabled: the text colour comes back.
+        box.ForeColor = Color.Red
+        box.DisabledColorMode = i68TextBox.DisabledModeColor.CurrentDisabledColor
+        For Each enabled As Boolean In {False, True}
+            box.Enabled = enabled
+            GetType(i68TextBox).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {Message.Create(box.Handle, 10, New IntPtr(CInt(enabled) * -1), IntPtr.Zero)})
+        Next
+        Assert.Equal(Color.Red, box.ForeColor)
         form.Close()
     End Sub
 

@@ -100,11 +100,17 @@ Public Class i68ActiveLabel
 
     Public Sub MakeFlashing()
 
+        ' The label is toggled on the thread that owns it, and not once flashing is disabled, so a
+        ' late toggle cannot hide it again after DisableFlashing.
+        Dim Toggle As MethodInvoker = Sub()
+                                          If Not Me.IsFlashingEnabled Then Exit Sub
+                                          Me.Visible = Not Me.Visible
+                                          Me.Refresh()
+                                      End Sub
         ' The flag is read once per cycle, so flashing stops within one FlashingInterval (250 ms
         ' by default).
         Do While Me.IsFlashingEnabled
-            Me.Visible = Not Me.Visible
-            Me.Refresh()
+            If Me.InvokeRequired Then Me.Invoke(Toggle) Else Toggle()
             Threading.Thread.Sleep(Me.FlashingInterval)
         Loop
 

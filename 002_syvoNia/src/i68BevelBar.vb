@@ -276,8 +276,8 @@ Public Class i68BevelBar
 
     Public Sub EnableAutoIncrement()
         IsAutoIncrementEnabled = True
-        ' Clamped by the Value setter, so this yields Minimum when Minimum is above 0.
-        Value = 0
+        ' The bar starts at the step floor, where IncrementValue steps it up.
+        Value = StepMinimum
         Dim m As New Threading.Thread(AddressOf IncrementValue)
         ' A background thread does not keep the process alive on exit.
         m.IsBackground = True
@@ -288,18 +288,22 @@ Public Class i68BevelBar
     ''' Runs on the thread started by EnableAutoIncrement and stops once IsAutoIncrementEnabled is
     ''' False. With StepMinimum 0 and StepMaximum 100, values 0 to 98 step up with Delay ms between
     ''' them, 99 goes to 100 with a 250 ms pause, and Case Else then loops again without sleeping
-    ''' until the flag clears.
+    ''' until the flag clears. Each step is made on the thread that owns the bar, and not once the
+    ''' flag has cleared.
     ''' </summary>
     Private Sub IncrementValue()
+        Dim StepUp As MethodInvoker = Sub()
+                                          If IsAutoIncrementEnabled Then Value = Value + 1
+                                      End Sub
         Do While IsAutoIncrementEnabled
             Select Case Value
                 Case StepMinimum To (StepMaximum - 2)
-                    Value = Value + 1
+                    If InvokeRequired Then Invoke(StepUp) Else StepUp()
                     If Delay > 0 Then
                         Threading.Thread.Sleep(Delay)
                     End If
                 Case (StepMaximum - 1)
-                    Value = Value + 1
+                    If InvokeRequired Then Invoke(StepUp) Else StepUp()
                     Threading.Thread.Sleep(250)
                 ' A Value below StepMinimum also lands here, so the bar never moves up to
                 ' StepMinimum by itself.

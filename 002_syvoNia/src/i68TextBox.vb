@@ -43,7 +43,7 @@ Public Class i68TextBox
                     BorderStyle = Windows.Forms.BorderStyle.None
                     HavetoDrawBorder = True
 
-                Case BorderStyles.FixedSingle
+                Case BorderStyles.FixedSingle, BorderStyles.FixedEnlarged, BorderStyles.InsetSingle
                     BorderStyle = Windows.Forms.BorderStyle.None
                     HavetoDrawBorder = True
 
@@ -126,9 +126,8 @@ Public Class i68TextBox
                             ' falls through to the base handler.
                             Exit Sub
                         Case DisabledModeColor.CurrentDisabledColor
-                            ' Setting ForeColor here also saves DisabledColor as the stored
-                            ' colour.
-                            ForeColor = DisabledColor
+                            ' The base colour is set, so the stored colour stays for the enable.
+                            MyBase.ForeColor = DisabledColor
                             Exit Sub
                     End Select
                 End If
