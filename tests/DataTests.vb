@@ -199,7 +199,7 @@ Public Class DataTests
         Dim milan As New FifaTeam With {.ID = 241}
         Assert.True(milan.GetPlayers())
         Dim player As FifaPlayer = milan.Players(9)
-        Assert.Equal({"Rossi Paolo", "Pablito", "Italy"}, {player.FullName, player.CommonName, player.Nationality})
+        Assert.Equal({"Rossi Paolo", "Pablito", "John", "Italy"}, {player.FullName, player.CommonName, player.JerseyName, player.Nationality})
         Assert.Equal(New Date(2004, 6, 4), player.Birthdate)
         Assert.Equal(1000, player.NationalTeamID)
         Assert.True(player.GetTeamLinks())
@@ -212,7 +212,8 @@ Public Class DataTests
         player.LastNameID = 3
         player.UpdateData()
         Dim row As DataRow = i68FifaManager.Database.Tables(14).Rows(0)
-        Assert.Equal("3 2 5 Italy " & player.Birthdate.ToString, row(50) & " " & row(35) & " " & row(89) & " " & row(69) & " " & row(0).ToString)
+        ' The stored IDs and day counter are written back, not the names and date made of them.
+        Assert.Equal("3 2 4 5 27 154000", row(50) & " " & row(35) & " " & row(87) & " " & row(89) & " " & row(69) & " " & row(0))
 
         Call New FifaName With {.ID = 1}.Delete()
         Assert.Equal({"Paolo"}, i68FifaManager.Database.Tables(13).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))

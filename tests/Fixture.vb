@@ -64,7 +64,7 @@ Friend Module Fixture
             ds.Tables.Add("t" & i)
         Next
         Fill(ds, 13, "2|0 name$|1 nameid", {0, "Rossi", 1, 1}, {0, "Paolo", 1, 2})
-        Fill(ds, 14, "90|0 birthdate@|69 nationality$|77 playerid", {77, 10}, {77, 20})
+        Fill(ds, 14, "90|0 birthdate|69 nationality|77 playerid", {77, 10}, {77, 20})
         Fill(ds, 15, "27|10 teamname$|26 teamid", {10, "Milan", 26, 241}, {10, "Inter", 26, 44}, {10, "Italia", 26, 1000})
         Dim links As String = "5|0 jerseynumber|1 position|2 artificialkey|3 teamid|4 playerid"
         For Each i As Integer In {16, 20}
@@ -73,7 +73,7 @@ Friend Module Fixture
         Fill(ds, 19, "32|1 kittype|18 collar|22 kitteam|27 teamkittypetechid|29 teamkitid|31 teamtechid",
              {29, 1, 31, 241, 22, 241, 27, 0, 1, 0, 18, 2}, {29, 2, 31, 241, 22, 241, 27, 1, 1, 1, 18, 3}, {29, 3, 31, 44, 22, 44, 27, 0, 1, 0, 18, 1})
         Fill(ds, 23, "94|0 birthdate|37 firstnameid|43 preferredposition1|53 lastnameid|74 nationality|82 playerid|91 playerjerseynameid|93 commonnameid",
-             {82, 10, 37, 2, 53, 1, 91, 1, 93, 5, 74, 27, 0, 154000, 43, 25}, {82, 20, 37, 4, 53, 3, 91, 3, 74, 14, 43, 7})
+             {82, 10, 37, 2, 53, 1, 91, 4, 93, 5, 74, 27, 0, 154000, 43, 25}, {82, 20, 37, 4, 53, 3, 91, 3, 74, 14, 43, 7})
         Fill(ds, 24, "3|0 name$|1 nameid|2 commonid", {0, "Rossi", 1, 1}, {0, "Paolo", 1, 2}, {0, "Smith", 1, 3}, {0, "John", 1, 4}, {0, "Pablito", 1, 5, 2, 5})
         Fill(ds, 29, "6|0 nationname$|1 nationid|5 teamid", {0, "Italy", 1, 27, 5, 1000}, {0, "England", 1, 14, 5, 3145})
         ds.AcceptChanges()

@@ -56,7 +56,7 @@ Public Class FifaPlayer
             Dim DBNamesTable As New DataView(i68FifaManager.Database.Tables(24))
             ' Every match is tested against all four IDs below. Rows that do not match leave that
             ' name unchanged.
-            DBNamesTable.RowFilter = "nameid = '" & LastNameID & "' OR nameid = '" & FirstNameID & "' OR commonid = '" & CommonNameID & "'"
+            DBNamesTable.RowFilter = "nameid = '" & LastNameID & "' OR nameid = '" & FirstNameID & "' OR nameid = '" & JerseyNameID & "' OR commonid = '" & CommonNameID & "'"
             DBNamesTable.RowStateFilter = DataViewRowState.CurrentRows
             For Each nameRow As DataRowView In DBNamesTable
                 If nameRow(1) = LastNameID Then
@@ -87,8 +87,11 @@ Public Class FifaPlayer
             DBLinkTable.RowFilter = "playerid = '" & ID & "'"
             DBLinkTable.Sort = "artificialkey"
             DBLinkTable.RowStateFilter = DataViewRowState.CurrentRows
-            ' Cleared so that reloading does not append duplicate links.
+            ' Cleared so that reloading does not append duplicate links or keep the old flags.
             TeamLinks.Clear()
+            IsFreeAgent = True
+            IsInNationalTeam = False
+            IsInWorldTeam = False
 
             If DBLinkTable.Count > 0 Then
                 For Each linkRow As DataRowView In DBLinkTable
@@ -105,8 +108,7 @@ Public Class FifaPlayer
                     If TeamLink.TeamID = 111072 Then
                         IsInWorldTeam = True
                     End If
-                    ' Any link at all clears the flag. With no rows, IsFreeAgent keeps its current
-                    ' value, which starts as True.
+                    ' Any link at all clears the flag. With no rows, IsFreeAgent stays True.
                     IsFreeAgent = False
                 Next
             End If
@@ -148,10 +150,11 @@ Public Class FifaPlayer
 
             i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(35) = Me.FirstNameID ' p12verp12ver
             i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(50) = Me.LastNameID ' p12verp12ver
-            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(87) = Me.FirstNameID ' p12verp12ver
+            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(87) = Me.JerseyNameID ' p12verp12ver
             i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(89) = Me.CommonNameID ' p12verp12ver
-            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(69) = Me.Nationality ' p12verp12ver
-            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(0) = Me.Birthdate ' p12verp12ver
+            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(69) = Me.CountryID ' p12verp12ver
+            ' The column holds the day counter that Load converted to Birthdate.
+            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(0) = DateDiff(DateInterval.Day, ConvertGregorianCountertoDate(0), Me.Birthdate) ' p12verp12ver
         End If
     End Sub
     Public Function UpdateTeamLinks() As Boolean
