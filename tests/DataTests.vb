@@ -105,7 +105,9 @@ Public Class DataTests
         Setup(i68FifaManager.GameVersions.Fifa11)
         i68FifaManager.Database = Db()
         M.DatabaseIsOpen = True
+        ' Rows without fifaid and with an empty shortname or nationid match no team.
         WriteWorkbook(M.ServicePath & "\i68Teams.xlsx", "i68id|i68name|fullname|shortname|city|fifaid|nationid|haslogo",
+                      "9|Nessuna|||Roma|||0", "10|Nazionale||Ital||||0",
                       "7|AC Milan|Associazione Calcio Milan|Milan|Milano|241|27|1", "8||||Milano|44|27|0")
 
         Dim program As New i68FifaForm
@@ -133,7 +135,7 @@ Public Class DataTests
         Dim header As String = String.Join("|", Enumerable.Range(0, 27).Select(Function(i) If(i = 9, "teamname", If(i = 26, "teamid", "c" & i))))
         Dim row As Func(Of String, Integer, String) = Function(n, id) String.Join("|", Enumerable.Range(0, 27).Select(Function(i) If(i = 9, n, If(i = 26, CStr(id), "0"))))
         WriteTable(M.ServicePath & "\teams.txt", header, row("Milan", 241), row("Inter", 44))
-        WriteTable(M.ServicePath & "\team_country.txt", "teamid|countryid", "1000|27")
+        WriteTable(M.ServicePath & "\team_country.txt", "teamid|countryid", "1000|27", "241|27")
         WriteTable(M.ServicePath & "\nations.txt", "nationname|nationid", "Italy|27")
         Dim kits As String = String.Join("|", Enumerable.Range(0, 23).Select(Function(i) "c" & i))
         WriteTable(M.ServicePath & "\Teamkits.txt", kits, "0|1|" & String.Join("|", Enumerable.Repeat("0", 20)) & "|44", "0|0|" & String.Join("|", Enumerable.Repeat("0", 20)) & "|44")
@@ -145,6 +147,8 @@ Public Class DataTests
         Assert.Equal({"Inter", "Milan"}, M.Teams.Select(Function(t) t.MainName))
         Assert.True(M.LoadKitCollectionfromEAExportedTable(M.ServicePath))
         Assert.Equal(3, M.Teams(0).KitsCollection)
+        Assert.True(M.LoadTeamListfromEAExportedTable(M.ServicePath, "", "27"))
+        Assert.Equal({"Milan"}, M.Teams.Select(Function(t) t.MainName))
 
         Assert.True(M.LoadTeamListfromi68UnicodeTable(M.ServicePath, "i68Teams.txt", "city = 'Milano'"))
         Assert.Equal({"Inter", "AC Milan"}, M.Teams.Select(Function(t) t.MainName))

@@ -37,6 +37,16 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
+    Public Sub AnInstalledDemoIsFoundAsADemo()
+        Dim manager As New i68FifaManager
+        Using New RegisteredGame("C:\Games\FIFA 11 demo\")
+            manager.GetGamePath(11)
+        End Using
+        Assert.Equal("C:\Games\FIFA 11 demo", manager.GamePath)
+        Assert.True(manager.IsDemoVersion)
+    End Sub
+
+    <Fact>
     Public Sub KitPositionBlocksAreReadAndWrittenBackBigEndian()
         Dim bytes(&H460) As Byte
         ' ShirtCrest block: left 1, top 2, right 300, bottom -4, stored big-endian.

@@ -12,6 +12,8 @@ Public Class ACCDBFile
             Dim strConnection As String
 
             FullName = Path + "\" + FileName
+            ' A new DataSet each time, so a second Load does not add the rows again.
+            Dataset = New DataSet
 
             If Not System.IO.File.Exists(FullName) Then
                 Return False

@@ -1665,7 +1665,7 @@ Public Class i68FifaForm
             TeamListOriginaltxt = PROG_LoadMethod1  'Orginal
         Else
             ' With the database closed, teams come from the exported table in ServicePath.
-            Manager.LoadTeamListfromEAExportedTable(Manager.ServicePath, "", 0)
+            Manager.LoadTeamListfromEAExportedTable(Manager.ServicePath, "", -1)
             TeamListOriginaltxt = PROG_LoadMethod2 'EDITED
         End If
 

@@ -439,7 +439,7 @@ Public Class i68FifaManager
     ''' <summary>
     ''' Treats each .txt in ServicePath as the file list of one archive named after the listing.
     ''' Returns the archive path relative to the Game folder for the first listing that contains
-    ''' FileName. Returns Nothing when no listing matches, and also after alert 45 on an exception.
+    ''' FileName. Returns Nothing when no listing matches, and also after alert 48 on an exception.
     ''' </summary>
     Public Function FindFifaFile(FileName As String) As String 'HERE FIND BIG 01
 
@@ -478,7 +478,7 @@ Public Class i68FifaManager
 
         Catch ex As Exception
 
-            ShowAlertMessage(45, IO.Path.GetFileName(FileName))
+            ShowAlertMessage(48, IO.Path.GetFileName(FileName))
 
             Return Nothing
 
@@ -515,7 +515,7 @@ Public Class i68FifaManager
 
         Catch ex As Exception
 
-            ShowAlertMessage(45, IO.Path.GetFileName(FileName))
+            ShowAlertMessage(48, IO.Path.GetFileName(FileName))
 
             Return -1
 
@@ -571,7 +571,7 @@ Public Class i68FifaManager
 
         Catch ex As Exception
 
-            ShowAlertMessage(45, IO.Path.GetFileName(FileName))
+            ShowAlertMessage(48, IO.Path.GetFileName(FileName))
 
             Return Nothing
 
@@ -652,6 +652,8 @@ Public Class i68FifaManager
                         If GamePath.EndsWith("\") Then GamePath = GamePath.Substring(0, GamePath.Length - 1)
                         Return
                     End If
+                    ' A demo path is skipped here, so the later blocks can find it as a demo.
+                    GamePath = Nothing
                 End If
             End If
 
@@ -667,6 +669,7 @@ Public Class i68FifaManager
                         If GamePath.EndsWith("\") Then GamePath = GamePath.Substring(0, GamePath.Length - 1)
                         Return
                     End If
+                    GamePath = Nothing
                 End If
             End If
 
@@ -1331,8 +1334,8 @@ Public Class i68FifaManager
 
                     Else
 
-                        If InStr(Team.MainName, Row("shortname")) <> 0 Then
-                            If Not IsDBNull(Row("nationid")) And Row("nationid") = Team.CountryID Then
+                        If Not IsDBNull(Row("shortname")) AndAlso InStr(Team.MainName, Row("shortname")) <> 0 Then
+                            If Not IsDBNull(Row("nationid")) AndAlso Row("nationid") = Team.CountryID Then
 
                                 If Not IsDBNull(Row("i68name")) Then Team.MainName = Row("i68name")
                                 If Not IsDBNull(Row("fullname")) Then Team.LongName = Row("fullname")
@@ -1465,6 +1468,9 @@ Public Class i68FifaManager
                 oTeam.MainName = Team(FieldNames.Teams_TeamName - 1)
                 oTeam.FifaName = Team(FieldNames.Teams_TeamName - 1)
                 oTeam.ShortName = Team(FieldNames.Teams_TeamName - 1)
+                ' The team's country comes from team_country; a team not listed there keeps 0.
+                Dim Country() As DataRow = teamcountry.Table.Select("teamid='" & oTeam.ID & "'")
+                If Country.Length > 0 Then oTeam.CountryID = Country(0)(1)
 
                 If CStr(CountryFilter) = -1 Or CountryFilter = oTeam.CountryID Then Teams.Add(oTeam)
 
@@ -1678,6 +1684,7 @@ Public Class i68FifaManager
             Else
 
                 ShowAlertMessage(72, "")
+                Return False
 
             End If
 
@@ -1861,6 +1868,7 @@ Public Class i68FifaManager
                 fifa.SaveDb(DatabaseFileName)
             Else
                 ShowAlertMessage(73, "")
+                Return False
 
             End If
 
@@ -1889,6 +1897,7 @@ Public Class i68FifaManager
                 fifa.SaveDb(FullDBName)
             Else
                 ShowAlertMessage(73, "")
+                Return False
 
             End If
 
