@@ -125,16 +125,16 @@ Friend Module Fixture
     End Sub
 
     ''' <summary>
-    ''' Runs Work and answers every dialog of the library it shows with Yes; returns the dialogs'
-    ''' titles in order.
+    ''' Runs Work and answers every dialog of the library it shows with Reply (Yes); returns the
+    ''' dialogs' titles in order.
     ''' </summary>
-    Function Alerts(ByVal Work As Action) As List(Of String)
+    Function Alerts(ByVal Work As Action, Optional ByVal Reply As DialogResult = DialogResult.Yes) As List(Of String)
         Dim titles As New List(Of String)
         Using answer As New Timer With {.Interval = 50}
             AddHandler answer.Tick, Sub()
                                         For Each box As i68MsgBox In Application.OpenForms.OfType(Of i68MsgBox).ToList()
                                             titles.Add(box.Controls.OfType(Of i68ShadowLabel).First.Text)
-                                            box.DialogResult = DialogResult.Yes
+                                            box.DialogResult = Reply
                                         Next
                                     End Sub
             answer.Start()

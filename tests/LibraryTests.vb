@@ -32,6 +32,10 @@ Public Class LibraryTests
         Using form As New i68FifaForm
             Assert.True(form.GetGameVersion())
             Assert.EndsWith(vbCrLf & game, form.MainLabelText)
+            ' A parent folder's number above the version and no other number: the version is shown.
+            manager.GamePath = game & "2015"
+            Assert.True(form.GetGameVersion())
+            Assert.EndsWith("FIFA 12 found at" & vbCrLf & game & "2015", form.MainLabelText)
         End Using
         Directory.Delete(game)
     End Sub

@@ -96,6 +96,26 @@ Public Class RegeneratorTests
     End Sub
 
     <Fact>
+    Public Sub AnUnknownSystemAnsweredNoOnlyExits()
+        Dim log As String = Manager.ServicePath & "\" & LogName & ".log"
+        Try
+            Assert.Single(Alerts(Sub() Regen.FifaForm_Load(Nothing, EventArgs.Empty), DialogResult.No))
+            For wait As Integer = 1 To 200
+                If File.Exists(log) AndAlso File.ReadAllText(log).Contains(": end") Then Exit For
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Next
+            ' The exit closes the window and the program right after the log's last line.
+            Threading.Thread.Sleep(500)
+            Assert.EndsWith(": end", File.ReadAllText(log).Trim())
+            Assert.DoesNotContain("begin", File.ReadAllText(log))
+        Finally
+            RemoveHandler Application.ThreadException, AddressOf i68FifaForm.InterceptINThreadErrors
+            RemoveHandler AppDomain.CurrentDomain.UnhandledException, AddressOf i68FifaForm.InterceptOUTThreadErrors
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GoIgnoringEditedFilesRebuildsOnlyTheTickedIndexes()
         Go(1)
 

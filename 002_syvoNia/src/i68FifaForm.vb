@@ -671,6 +671,7 @@ Public Class i68FifaForm
                     ' by itself keep the process alive.
                     ExitThread.IsBackground = True
                     ExitThread.Start()
+                    Exit Sub
                 End If
         End Select
 
@@ -1205,12 +1206,13 @@ Public Class i68FifaForm
                 LBLText &= "Old FIFA " & CStr(i68Functions.FindNumbersintheString(Manager.GamePath)(0)) & " " & Found
 
             Case Is > 10
-                Dim x As Integer = i68Functions.FindNumbersintheString(Manager.GamePath)(0)
+                Dim numbers As List(Of Integer) = i68Functions.FindNumbersintheString(Manager.GamePath)
+                Dim x As Integer = numbers(0)
                 ' The first number in the path can belong to a parent folder. In
                 ' "D:\Games2015\FIFA 12", 2015 is larger than the version, so the second number,
-                ' 12, is used.
+                ' 12, is used. A path with no second number shows the detected version.
                 If x > CInt(Manager.GameVersionOn) Then
-                    x = i68Functions.FindNumbersintheString(Manager.GamePath)(1)
+                    x = If(numbers.Count > 1, numbers(1), CInt(Manager.GameVersionOn))
                 End If
 
                 If Not Manager.IsDemoVersion Then
@@ -1329,13 +1331,15 @@ Public Class i68FifaForm
         End If
 
         ' A read-only game folder gets its attribute removed, and a failed removal shows message
-        ' 53 and exits. Otherwise only the last data container is checked.
+        ' 53 and exits. Otherwise only the last data container is checked. Each failure here marks
+        ' the work interrupted and stops, and OpenApplication then exits.
         If i68Functions.IsReadOnly(Manager.GamePath) Then
             Me.WriteLogLine(MSG_Remove_ReadOnly_KO)
             If i68Functions.RemoveReadOnlyAttribute(Manager.GamePath) = False Then
                 Manager.ShowAlertMessage(53, "")
                 Me.WriteLogLine(MSG_Work_Gone_Wrong_KO)
-                Me.ExitApplication()
+                Me.IsWorkInterrupted = True
+                Exit Sub
             Else
                 Me.WriteLogLine(MSG_Work_Gone_Wrong_OK)
             End If
@@ -1344,7 +1348,8 @@ Public Class i68FifaForm
             If i68Functions.IsReadOnly(Manager.GamePath & "\Game\data" & CStr(Manager.LastBigFileID) & ".big") Then
                 Manager.ShowAlertMessage(54, "")
                 Me.WriteLogLine(MSG_Work_Gone_Wrong_KO)
-                Me.ExitApplication()
+                Me.IsWorkInterrupted = True
+                Exit Sub
             Else
                 Me.WriteLogLine(MSG_Work_Gone_Wrong_OK)
             End If
@@ -1387,7 +1392,8 @@ Public Class i68FifaForm
         If Not Manager.GetFifaFilesList() Then
             Me.WriteLogLine("***************************")
             Me.WriteLogLine(Date.Now.ToString & ": " & "abort")
-            Me.ExitApplication()
+            Me.IsWorkInterrupted = True
+            Exit Sub
         End If
 
         ' The game environment opens before the database, and Photoshop opens last.
@@ -1512,6 +1518,7 @@ Public Class i68FifaForm
                 Me.WriteLogLine(Date.Now.ToString & ": " & "abort")
                 Me.IsWorkInterrupted = True
                 Me.ExitApplication()
+                Exit Sub
             End Try
 
             ' The extension test is case-sensitive. Only these exact lower-case extensions get a
@@ -1685,8 +1692,6 @@ Public Class i68FifaForm
         If Not Me.IsWorkInterrupted Then
             Me.CurrentStatus = FormStatusModes.Waiting
         Else
-
-            Stop
             Me.ExitApplication()
         End If
     End Sub
