@@ -186,9 +186,9 @@ Public Class i68FifaFullForm
 
 
             Dim MyFontSize As Single = 12
-            ' The font scales with the screen height, not the capped form height. On a 1080 pixel
-            ' high area, 12 * 1080 / 768 = 16.875 points, though the form is 768 tall.
-            MyFontSize = (My.Computer.Screen.WorkingArea.Height * MyFontSize) / 768
+            ' The font scales with the capped form height, so on any area 768 pixels high or more
+            ' it stays 12 points.
+            MyFontSize = (Me.Height * MyFontSize) / 768
 
             MyFont = New System.Drawing.Font("Verdana", MyFontSize)
 
@@ -198,7 +198,7 @@ Public Class i68FifaFullForm
 
             Dim MyFontSize As Single = 11
             ' With the same scaling, a 720 pixel high area gives 11 * 720 / 768 = 10.3125 points.
-            MyFontSize = (My.Computer.Screen.WorkingArea.Height * MyFontSize) / 768
+            MyFontSize = (Me.Height * MyFontSize) / 768
 
             MyFont = New System.Drawing.Font("Verdana", MyFontSize)
 

@@ -188,7 +188,7 @@ Public Class i68MsgBox
                 Select Case ActiveForm.Height
                     Case Is < 220
                         Me.Height = 200
-                    Case 221 To 600
+                    Case 220 To 600
                         Me.Height = 220
                     Case 601 To 768
                         Me.Height = ActiveForm.Height * 30 / 100
@@ -201,7 +201,7 @@ Public Class i68MsgBox
                 Select Case ActiveForm.Width
                     Case Is < 390
                         Me.Width = 350
-                    Case 391 To 800
+                    Case 390 To 800
                         Me.Width = 400
                     Case 801 To 1368
                         Me.Width = ActiveForm.Width * 32 / 100
@@ -347,7 +347,7 @@ Public Class i68MsgBox
                 Me.Controls.Add(Me.YesButton)
                 Me.Controls.Add(Me.NoButton)
                 Me.Controls.Add(Me.NullButton)
-                Me.ActiveControl = Me.CancelButton
+                Me.ActiveControl = Me.NullButton
 
             Case DialogStyle.GenericInput
                 Me.Controls.Add(Me.txtInput)
@@ -385,6 +385,7 @@ Public Class i68MsgBox
         p.AddRectangle(rectangle)
         g.FillPath(b, p)
         b.Dispose()
+        p.Dispose()
     End Sub
 
     Private Sub DrawBorder(ByVal g As Graphics, ByVal rectangle As Rectangle)

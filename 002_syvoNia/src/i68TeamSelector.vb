@@ -616,12 +616,12 @@ Public Class i68TeamSelector
 
             .KeyName = "TeamSelectorLabel2"
             _Description = .ReadKey
-            If Not IsNothing(SelectedTeam) Then _Description = _Description & " " & SelectedTeam.ID
             If _Description <> "" Then
                 lblTeamID.Text = _Description
             Else
                 lblTeamID.Text = "Selected Team ID:"
             End If
+            If Not IsNothing(SelectedTeam) Then lblTeamID.Text = lblTeamID.Text & " " & SelectedTeam.ID
 
             .KeyName = "TeamSelectorLabel3"
             _Description = .ReadKey
