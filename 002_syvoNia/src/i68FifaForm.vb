@@ -87,7 +87,7 @@ Public Class i68FifaForm
     Public Property NeedSlimDX As Boolean = False
     Public Property CurrentJob As Integer = 0
 
-#Region "FifaFormId Properties"
+#Region "Custom Properties"
 
     ''' <summary>
     ''' The event is raised on every set, even with the same value, and it reloads the language file
@@ -550,16 +550,16 @@ Public Class i68FifaForm
     Private Sub FifaForm_BarLogButtonClick(sender As Object, e As EventArgs) _
     Handles bbBar.LogButtonClick
 
-        Dim LogInfogPage As New i68InfoForm
-        LogInfogPage.InfoMode = i68InfoForm.InfoModes.Text
+        Dim LogInfoPage As New i68InfoForm
+        LogInfoPage.InfoMode = i68InfoForm.InfoModes.Text
 
         If IO.File.Exists(Manager.ServicePath & "\" & Application.ProductName & ".log") Then
-            LogInfogPage.FileName = Manager.ServicePath & "\" & Application.ProductName & ".log"
+            LogInfoPage.FileName = Manager.ServicePath & "\" & Application.ProductName & ".log"
         Else
             Exit Sub
         End If
 
-        LogInfogPage.Show(Me)
+        LogInfoPage.Show(Me)
 
     End Sub
 
@@ -676,16 +676,16 @@ Public Class i68FifaForm
         End Select
 
         If Not Me.DesignMode Then
-            Dim SinCosTread As Threading.Thread
+            Dim StartupThread As Threading.Thread
             ' GetGameVersion runs here on the UI thread and may show dialogs and the folder
             ' browser before any worker starts.
             If GetGameVersion() Then
-                SinCosTread = New Threading.Thread(AddressOf OpenApplication)
+                StartupThread = New Threading.Thread(AddressOf OpenApplication)
             Else
-                SinCosTread = New Threading.Thread(AddressOf ExitApplication)
+                StartupThread = New Threading.Thread(AddressOf ExitApplication)
             End If
-            SinCosTread.IsBackground = False
-            SinCosTread.Start()
+            StartupThread.IsBackground = False
+            StartupThread.Start()
         End If
     End Sub
 
@@ -820,7 +820,7 @@ Public Class i68FifaForm
     ''' Returns True only when the chosen folder holds game\fifa.exe. In that case it also sets
     ''' GamePath, GameVersionOn and LastBigFileID.
     ''' </summary>
-    Public Function BrowseGamePath(ByVal Kunta As Integer)
+    Public Function BrowseGamePath(ByVal Attempt As Integer)
         Dim PROG_Desc As String
 
         Dim ld As INIFile = Me.LanguageReader
@@ -864,7 +864,7 @@ Public Class i68FifaForm
                     Return True
                 Else
                     ' Only the first attempt shows message 5. SearchGamePath passes 0, then 1.
-                    If Kunta = 0 Then
+                    If Attempt = 0 Then
                         Manager.ShowAlertMessage(5, "")
                     End If
                     Return False
@@ -1268,15 +1268,15 @@ Public Class i68FifaForm
         End If
 
         ld.KeyName = "OperationSucceeded"
-        Dim MSG_Work_Gone_Wrong_OK As String = ld.ReadKey
-        If MSG_Work_Gone_Wrong_OK = "" Then
-            MSG_Work_Gone_Wrong_OK = "Operation succeeded."
+        Dim MSG_Work_OK As String = ld.ReadKey
+        If MSG_Work_OK = "" Then
+            MSG_Work_OK = "Operation succeeded."
         End If
 
         ld.KeyName = "OperationFailed"
-        Dim MSG_Work_Gone_Wrong_KO As String = ld.ReadKey
-        If MSG_Work_Gone_Wrong_KO = "" Then
-            MSG_Work_Gone_Wrong_KO = "Operation failed."
+        Dim MSG_Work_KO As String = ld.ReadKey
+        If MSG_Work_KO = "" Then
+            MSG_Work_KO = "Operation failed."
         End If
 
         ld.KeyName = "GamePath"
@@ -1286,9 +1286,9 @@ Public Class i68FifaForm
         End If
 
         ld.KeyName = "RORemoving"
-        Dim MSG_Remove_ReadOnly_KO As String = ld.ReadKey
-        If MSG_Remove_ReadOnly_KO = "" Then
-            MSG_Remove_ReadOnly_KO = "Removing read only attribute"
+        Dim MSG_Remove_ReadOnly As String = ld.ReadKey
+        If MSG_Remove_ReadOnly = "" Then
+            MSG_Remove_ReadOnly = "Removing read only attribute"
         End If
 
         ld = Nothing
@@ -1318,7 +1318,6 @@ Public Class i68FifaForm
 
         'Scrive il file di log
         If Not Me.DesignMode Then
-            Dim livello_di_sicurezza As String = Manager.ServicePath & "\" & Application.ProductName & ".log"
             ' The log is truncated at every start, including the restart after StartDBRestoring,
             ' so it holds one session only.
             Dim sw As New System.IO.StreamWriter(Manager.ServicePath & "\" & Application.ProductName & ".log", False)
@@ -1334,24 +1333,24 @@ Public Class i68FifaForm
         ' 53 and exits. Otherwise only the last data container is checked. Each failure here marks
         ' the work interrupted and stops, and OpenApplication then exits.
         If i68Functions.IsReadOnly(Manager.GamePath) Then
-            Me.WriteLogLine(MSG_Remove_ReadOnly_KO)
+            Me.WriteLogLine(MSG_Remove_ReadOnly)
             If i68Functions.RemoveReadOnlyAttribute(Manager.GamePath) = False Then
                 Manager.ShowAlertMessage(53, "")
-                Me.WriteLogLine(MSG_Work_Gone_Wrong_KO)
+                Me.WriteLogLine(MSG_Work_KO)
                 Me.IsWorkInterrupted = True
                 Exit Sub
             Else
-                Me.WriteLogLine(MSG_Work_Gone_Wrong_OK)
+                Me.WriteLogLine(MSG_Work_OK)
             End If
         Else
             ' Checks the last data container, for example "data7.big" when LastBigFileID is 7.
             If i68Functions.IsReadOnly(Manager.GamePath & "\Game\data" & CStr(Manager.LastBigFileID) & ".big") Then
                 Manager.ShowAlertMessage(54, "")
-                Me.WriteLogLine(MSG_Work_Gone_Wrong_KO)
+                Me.WriteLogLine(MSG_Work_KO)
                 Me.IsWorkInterrupted = True
                 Exit Sub
             Else
-                Me.WriteLogLine(MSG_Work_Gone_Wrong_OK)
+                Me.WriteLogLine(MSG_Work_OK)
             End If
         End If
 
@@ -1376,16 +1375,16 @@ Public Class i68FifaForm
             End If
         End If
 
-        Dim Lambo As New List(Of String)
-        Dim GambaFL As String
+        Dim WorkFiles As New List(Of String)
+        Dim WorkFile As String
 
-        i68Functions.CreatePathFilesList(Manager.ResourcesPath & "\WorkFiles", Lambo)
+        i68Functions.CreatePathFilesList(Manager.ResourcesPath & "\WorkFiles", WorkFiles)
 
         ' Copies only files not already present by name, so existing copies in ServicePath are
         ' never refreshed.
-        For Each GambaFL In Lambo
-            If Not IO.File.Exists(Manager.ServicePath & "\" & Path.GetFileName(GambaFL)) Then
-                IO.File.Copy(GambaFL, Manager.ServicePath & "\" & Path.GetFileName(GambaFL), True)
+        For Each WorkFile In WorkFiles
+            If Not IO.File.Exists(Manager.ServicePath & "\" & Path.GetFileName(WorkFile)) Then
+                IO.File.Copy(WorkFile, Manager.ServicePath & "\" & Path.GetFileName(WorkFile), True)
             End If
         Next
 
@@ -1532,9 +1531,9 @@ Public Class i68FifaForm
                     If File.Exists(Pf.FifaName) Then
                         ' The backup is keyed by bare file name. Two patch files with the same
                         ' name in different folders share one backup, and the last copy wins.
-                        Dim Ard As String = Manager.BackupPath & "\" & Pf.FileName
+                        Dim BackupFile As String = Manager.BackupPath & "\" & Pf.FileName
                         'Backuppa i file .ini sovrascritti
-                        System.IO.File.Copy(Pf.FifaName, Ard, True)
+                        System.IO.File.Copy(Pf.FifaName, BackupFile, True)
                         Me.WriteLogLine(MSG_MainText4)
                     End If
 
@@ -2180,9 +2179,9 @@ Public Class i68FifaForm
 
         ' OpenApplication reruns InitializeSystem. It rewrites the log and, when NeedDatabase is
         ' set, reopens the restored database.
-        Dim SinCosTread As New Threading.Thread(AddressOf OpenApplication)
-        SinCosTread.IsBackground = False
-        SinCosTread.Start()
+        Dim StartupThread As New Threading.Thread(AddressOf OpenApplication)
+        StartupThread.IsBackground = False
+        StartupThread.Start()
 
     End Sub
 
@@ -2537,9 +2536,9 @@ Public Class i68FifaForm
         Try
             ' Try to open file.
 
-            Dim seila As New System.IO.StreamWriter(Manager.ServicePath & "\" & Application.ProductName & ".log", True)
-            seila.WriteLine(Text)
-            seila.Close()
+            Dim sw As New System.IO.StreamWriter(Manager.ServicePath & "\" & Application.ProductName & ".log", True)
+            sw.WriteLine(Text)
+            sw.Close()
         Catch ex As Exception
         End Try
     End Sub
