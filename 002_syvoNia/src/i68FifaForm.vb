@@ -1622,18 +1622,18 @@ Public Class i68FifaForm
         ld = Nothing
 
         Dim PlayerListLoadType As Boolean = False
-        Dim PlayerListOriginaltxt As String
+        Dim PlayerListSourceText As String
         ' With the database closed nothing is loaded here, and Manager.Players is returned as it
         ' stands.
         If Manager.DatabaseIsOpen Then
             Manager.LoadPlayerListfromDBTable(True)
-            PlayerListOriginaltxt = PROG_LoadMethod2  'Orginal
+            PlayerListSourceText = PROG_LoadMethod2
         Else
 
-            PlayerListOriginaltxt = PROG_LoadMethod1 'EDITED
+            PlayerListSourceText = PROG_LoadMethod1
         End If
 
-        Me.WriteLogLine(MSG_CodeLoad & " " & PlayerListOriginaltxt)
+        Me.WriteLogLine(MSG_CodeLoad & " " & PlayerListSourceText)
         Me.MainLabelText = MSG_CodeLoad & "."
 
         Return Manager.Players
@@ -1664,18 +1664,18 @@ Public Class i68FifaForm
 
         ld = Nothing
 
-        Dim TeamListOriginaltxt As String
+        Dim TeamListSourceText As String
 
         If Manager.DatabaseIsOpen Then
             Manager.LoadTeamListfromDBTable(True)
-            TeamListOriginaltxt = PROG_LoadMethod1  'Orginal
+            TeamListSourceText = PROG_LoadMethod1
         Else
             ' With the database closed, teams come from the exported table in ServicePath.
             Manager.LoadTeamListfromEAExportedTable(Manager.ServicePath, "", -1)
-            TeamListOriginaltxt = PROG_LoadMethod2 'EDITED
+            TeamListSourceText = PROG_LoadMethod2
         End If
 
-        Me.WriteLogLine(MSG_CodeTeam & " " & TeamListOriginaltxt)
+        Me.WriteLogLine(MSG_CodeTeam & " " & TeamListSourceText)
         Me.MainLabelText = MSG_CodeTeam & "."
 
 
