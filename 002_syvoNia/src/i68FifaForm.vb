@@ -1723,7 +1723,7 @@ Public Class i68FifaForm
         Me.MainLabelText = MSG_OpenDB
         Me.WriteLogLine(MSG_OpenDB)
 
-        Me.bbBar.Delay = CInt(1)
+        Me.bbBar.Delay = 1
         Me.bbBar.StepMinimum = 0
         Me.bbBar.StepMaximum = 100
         If Me.IsWorkInterrupted Then
@@ -1836,10 +1836,10 @@ Public Class i68FifaForm
             Exit Sub
         End If
 
-        ' Version 1 and Fifa11 use FifaLibrary11, and every other version uses FifaLibrary.
+        ' FifaManager12 and Fifa11 use FifaLibrary11, and every other version uses FifaLibrary.
         Select Case Manager.GameVersionOn
 
-            Case 1, i68FifaManager.GameVersions.Fifa11
+            Case i68FifaManager.GameVersions.FifaManager12, i68FifaManager.GameVersions.Fifa11
                 If Not FifaLibrary11.FifaEnvironment.Initialize Then
 
                     Application.Exit()
@@ -1862,7 +1862,7 @@ Public Class i68FifaForm
         End If
 
         Select Case Manager.GameVersionOn
-            Case 1, i68FifaManager.GameVersions.Fifa11
+            Case i68FifaManager.GameVersions.FifaManager12, i68FifaManager.GameVersions.Fifa11
                 If FifaLibrary11.FifaEnvironment.OpenFat() Then
                     Me.WriteLogLine(MSG_FatOpened)
                 Else
@@ -1934,7 +1934,7 @@ Public Class i68FifaForm
 
         ' Each data volume gets a 10-wide slice of the 0 to 115 bar. Volume 3, for example, uses
         ' steps 30 to 39, and volumes 0 to 7 fill 0 to 79.
-        For GameVol = 0 To CInt(Manager.LastBigFileID)
+        For GameVol = 0 To Manager.LastBigFileID
             If Me.IsWorkInterrupted Then
                 Exit For
             End If
@@ -1959,8 +1959,8 @@ Public Class i68FifaForm
         Next
 
         ' The extra groups depend on the target version GameVersionFor, not on the detected one.
-        ' They are skipped for 1 and Fifa11.
-        If Not Manager.GameVersionFor = 1 And Not Manager.GameVersionFor = i68FifaManager.GameVersions.Fifa11 Then
+        ' They are skipped for FifaManager12 and Fifa11.
+        If Not Manager.GameVersionFor = i68FifaManager.GameVersions.FifaManager12 And Not Manager.GameVersionFor = i68FifaManager.GameVersions.Fifa11 Then
 
             If Not Me.IsWorkInterrupted And Me.isIndexRegenerationRequired(8) Then
 
