@@ -241,13 +241,13 @@ Public Class i68FifaManager
     ''' example "data3.big"). Returns that name when no exception occurs, even when the archive is
     ''' absent and nothing was removed. Returns Nothing after alert 52 on an exception.
     ''' </summary>
-    Public Function DeleteFileReference(BigFileName As String, FileName As String) As String 'HERE DeleteReference 02
+    Public Function DeleteFileReference(BigFileName As String, FileName As String) As String
 
         Dim FileCurrentArchive As String
 
         Try
 
-            Dim BigFSWorker As New FifaFSWorker 'BIGWORKER1
+            Dim BigFSWorker As New FifaFSWorker
 
             BigFSWorker.ProgramPath = ResourcesPath
             BigFSWorker.FifaPath = GamePath
@@ -282,11 +282,11 @@ Public Class i68FifaManager
     ''' Builds the archive name "data" &amp; BigFileID &amp; ".big" (ID 3 gives "data3.big").
     ''' Returns True unless an exception occurs; a missing archive is not treated as a failure.
     ''' </summary>
-    Public Function DeleteFileReference(BigFileID As Integer, FileName As String) As Boolean 'HERE DeleteReference 01
+    Public Function DeleteFileReference(BigFileID As Integer, FileName As String) As Boolean
 
         Try
 
-            Dim BigFSWorker As New FifaFSWorker 'BIGWORKER1
+            Dim BigFSWorker As New FifaFSWorker
 
             BigFSWorker.ProgramPath = ResourcesPath
             BigFSWorker.FifaPath = GamePath
@@ -441,7 +441,7 @@ Public Class i68FifaManager
     ''' Returns the archive path relative to the Game folder for the first listing that contains
     ''' FileName. Returns Nothing when no listing matches, and also after alert 48 on an exception.
     ''' </summary>
-    Public Function FindFifaFile(FileName As String) As String 'HERE FIND BIG 01
+    Public Function FindFifaFile(FileName As String) As String
 
         Dim Findtxt As New TXTFile
         Dim FilesList As New ArrayList
@@ -493,7 +493,7 @@ Public Class i68FifaManager
     ''' the highest-numbered one wins. Returns -1 both when nothing matches and on an exception, so
     ''' callers cannot tell the two cases apart.
     ''' </summary>
-    Public Function FindFifaFileDataBigNumber(FileName As String) As Integer 'HERE FIND BIG 0
+    Public Function FindFifaFileDataBigNumber(FileName As String) As Integer
 
         Dim Findtxt As New TXTFile
 
@@ -530,9 +530,7 @@ Public Class i68FifaManager
     ''' hit is converted to backslashes and cut at the first ";", so "a/b.rx3;rest" becomes
     ''' "a\b.rx3". Returns an empty list when nothing matches and Nothing on an exception.
     ''' </summary>
-    Public Function FindFifaFileFolders(FileName As String) As ArrayList 'HERE GETtextures 01
-
-        Dim WorkBWorker As New FifaFSWorker
+    Public Function FindFifaFileFolders(FileName As String) As ArrayList
 
         Dim txt As New TXTFile
         Dim BigFolders As New ArrayList
@@ -863,7 +861,7 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function GetFifaFilesList()
 
-        Dim BigFSWorker As New FifaFSWorker 'BIGWORKER1
+        Dim BigFSWorker As New FifaFSWorker
 
         Try
 
