@@ -213,7 +213,7 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function CreateAssetBigFile(BigFileName As String, StandardFileName As String) As Boolean
 
-        Dim biffile As FifaLibrary11.FifaBigFile = Nothing
+        Dim BigFile As FifaLibrary11.FifaBigFile = Nothing
         Dim ArchivedFile As FifaLibrary11.FifaFile = FifaLibrary11.FifaEnvironment.FifaFat.GetArchivedFile(BigFileName)
 
         If ArchivedFile IsNot Nothing Then
@@ -221,11 +221,11 @@ Public Class i68FifaManager
                 ArchivedFile.Decompress()
             End If
 
-            biffile = New FifaLibrary11.FifaBigFile(ArchivedFile)
+            BigFile = New FifaLibrary11.FifaBigFile(ArchivedFile)
 
             Return True
         ElseIf IO.File.Exists(StandardFileName) Then
-            biffile = New FifaLibrary11.FifaBigFile(StandardFileName)
+            BigFile = New FifaLibrary11.FifaBigFile(StandardFileName)
 
             Return True
         Else
@@ -443,7 +443,7 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function FindFifaFile(FileName As String) As String
 
-        Dim Findtxt As New TXTFile
+        Dim ListingFile As New TXTFile
         Dim FilesList As New ArrayList
         Dim FoundValue As String
 
@@ -455,9 +455,9 @@ Public Class i68FifaManager
 
             For Each SingleTXTFile As String In FilesList
 
-                Findtxt.FullName = SingleTXTFile
+                ListingFile.FullName = SingleTXTFile
 
-                If Findtxt.SearchString(FileName) Then
+                If ListingFile.SearchString(FileName) Then
                     ' The first five characters of the listing name decide where the archive
                     ' lives. "cards" maps to the fixed cards0.big path, "2dhea" maps to the heads
                     ' folder, and anything else maps to the Game folder itself. For example,
@@ -495,7 +495,7 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function FindFifaFileDataBigNumber(FileName As String) As Integer
 
-        Dim Findtxt As New TXTFile
+        Dim ListingFile As New TXTFile
 
         FileName = FileName.ToLower.Replace("\", "/")
 
@@ -503,10 +503,10 @@ Public Class i68FifaManager
 
             For n As Integer = LastBigFileID To 0 Step -1
 
-                Findtxt.FullName = ServicePath & "\data" & n.ToString & ".txt"
+                ListingFile.FullName = ServicePath & "\data" & n.ToString & ".txt"
 
-                If IO.File.Exists(Findtxt.FullName) Then
-                    If Findtxt.SearchString(FileName) Then
+                If IO.File.Exists(ListingFile.FullName) Then
+                    If ListingFile.SearchString(FileName) Then
                         Return n
                     End If
                 End If
@@ -532,7 +532,7 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function FindFifaFileFolders(FileName As String) As ArrayList
 
-        Dim txt As New TXTFile
+        Dim ListingFile As New TXTFile
         Dim BigFolders As New ArrayList
         Dim FileList As ArrayList
         Dim FileFolder As String
@@ -543,12 +543,12 @@ Public Class i68FifaManager
 
             For n As Integer = LastBigFileID To 0 Step -1
 
-                txt.FullName = ServicePath & "\data" & n.ToString & ".txt"
-                If IO.File.Exists(txt.FullName) Then
+                ListingFile.FullName = ServicePath & "\data" & n.ToString & ".txt"
+                If IO.File.Exists(ListingFile.FullName) Then
 
                     FileList = New ArrayList
 
-                    FileList = txt.SearchStringLines(FileName.ToLower)
+                    FileList = ListingFile.SearchStringLines(FileName.ToLower)
 
                     If Not IsNothing(FileList)
                         For Each FilePathAndName As String In FileList
@@ -676,7 +676,7 @@ Public Class i68FifaManager
                 ' The disk search uses GameVersionSearch rather than n, so each pass of the loop
                 ' looks for the requested version's folder name. A hit there sets GameVersionOn to
                 ' GameVersionSearch, not to n.
-                GetGamePathII(GameVersionSearch)
+                SearchGamePathOnDisk(GameVersionSearch)
             End If
 
             '' PROGRAMFILES/DEMO VERSION
@@ -733,7 +733,7 @@ Public Class i68FifaManager
     ''' GameVersionOn. Any exception is swallowed and leaves GamePath as it was, so GetGamePath
     ''' simply moves on.
     ''' </summary>
-    Private Sub GetGamePathII(GameVersionSearch As Integer)
+    Private Sub SearchGamePathOnDisk(GameVersionSearch As Integer)
 
         Dim MainPath As String
 
@@ -928,7 +928,7 @@ Public Class i68FifaManager
     ''' team, and CountryFilter "-1" means any nationality. Returns False when no player matches,
     ''' exactly as on an error.
     ''' </summary>
-    Public Function GetPlayersSelection(QueryFilter As String, CountryFilter As String, TeamFilter As Integer, snFullNames As Boolean) As Boolean
+    Public Function GetPlayersSelection(QueryFilter As String, CountryFilter As String, TeamFilter As Integer, WithFullNames As Boolean) As Boolean
 
         Dim oPlayer As FifaPlayer
 
@@ -971,7 +971,7 @@ Public Class i68FifaManager
 
                     If CountryFilter = -1 Or CountryFilter = DBPlayer(FieldNames.Players_Nationality) Then
 
-                        If snFullNames Then
+                        If WithFullNames Then
 
                             Dim idName As Integer
 
@@ -1072,21 +1072,21 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function LoadKitCollectionfromDBTable() As Boolean
 
-        Dim DBNationsTable As DataRowCollection
-        Dim TeamKit As FifaTeam
+        Dim DBKitsTable As DataRowCollection
+        Dim Team As FifaTeam
 
         Try
 
-            DBNationsTable = Database.Tables(TableNames11.TeamKits).Rows
+            DBKitsTable = Database.Tables(TableNames11.TeamKits).Rows
 
-            For Each Row As DataRow In DBNationsTable
-                For Each TeamKit In Teams
-                    If TeamKit.ID = Row(22) Then
+            For Each Row As DataRow In DBKitsTable
+                For Each Team In Teams
+                    If Team.ID = Row(22) Then
 
                         ' Row(22) is compared with the team ID and Row(1) is used as the bit
                         ' position. Both are fixed positions in the table at
                         ' TableNames11.TeamKits.
-                        TeamKit.KitsCollection += 2 ^ (Row(1))
+                        Team.KitsCollection += 2 ^ (Row(1))
 
                     End If
                 Next
@@ -1114,8 +1114,8 @@ Public Class i68FifaManager
     Public Function LoadKitCollectionfromEAExportedTable(Path As String) As Boolean
 
         Dim teamkitsfile As TXTFile
-        Dim DBNationsTable As DataRowCollection
-        Dim TeamKit As FifaTeam
+        Dim DBKitsTable As DataRowCollection
+        Dim Team As FifaTeam
 
         Try
 
@@ -1126,13 +1126,13 @@ Public Class i68FifaManager
             teamkitsfile.EncodingSet = "unicode"
             teamkitsfile.LoadTable()
 
-            DBNationsTable = teamkitsfile.Table.Rows
+            DBKitsTable = teamkitsfile.Table.Rows
 
-            For Each Row As DataRow In DBNationsTable
-                For Each TeamKit In Teams
-                    If TeamKit.ID = Row(22) Then
+            For Each Row As DataRow In DBKitsTable
+                For Each Team In Teams
+                    If Team.ID = Row(22) Then
 
-                        TeamKit.KitsCollection += 2 ^ (Row(1))
+                        Team.KitsCollection += 2 ^ (Row(1))
 
                     End If
                 Next
@@ -1189,10 +1189,10 @@ Public Class i68FifaManager
     End Function
 
     ''' <summary>
-    ''' Loads every current player with no filter. Names are resolved only when snFullNames is set;
+    ''' Loads every current player with no filter. Names are resolved only when WithFullNames is set;
     ''' otherwise FullName stays unset.
     ''' </summary>
-    Public Function LoadPlayerListfromDBTable(snFullNames As Boolean) As Boolean
+    Public Function LoadPlayerListfromDBTable(WithFullNames As Boolean) As Boolean
 
         Dim oPlayer As FifaPlayer
 
@@ -1211,7 +1211,7 @@ Public Class i68FifaManager
                 oPlayer = New FifaPlayer
                 oPlayer.ID = DBPlayer(FieldNames.Players_PlayerID)
 
-                If snFullNames Then
+                If WithFullNames Then
 
                     Dim idName As Integer
 
@@ -1372,7 +1372,7 @@ Public Class i68FifaManager
     ''' the optional i68Teams.xlsx overlay replaces them. A missing overlay file is skipped without
     ''' notice, and the overlay's own result is ignored.
     ''' </summary>
-    Public Function LoadTeamListfromDBTable(sni68Data As Boolean) As Boolean
+    Public Function LoadTeamListfromDBTable(Withi68Data As Boolean) As Boolean
 
         Dim oTeam As FifaTeam
 
@@ -1397,7 +1397,7 @@ Public Class i68FifaManager
 
             Next
 
-            If sni68Data Then
+            If Withi68Data Then
                 If IO.File.Exists(ServicePath & "\i68Teams.xlsx") Then
                     LoadTeamsExtraDatafromi68ExcelFile(ServicePath, "i68Teams.xlsx")
                 End If
@@ -2093,9 +2093,9 @@ Public Class i68FifaManager
 
     ''' <summary>
     ''' Same as LoadTeamListfromDBTable but with a RowFilter. The xlsx overlay runs only when
-    ''' sni68Data is set.
+    ''' Withi68Data is set.
     ''' </summary>
-    Public Function SelectTeams(QueryFilter As String, sni68Data As Boolean) As Boolean
+    Public Function SelectTeams(QueryFilter As String, Withi68Data As Boolean) As Boolean
 
         Dim oTeam As FifaTeam
 
@@ -2120,7 +2120,7 @@ Public Class i68FifaManager
 
             Next
 
-            If sni68Data Then
+            If Withi68Data Then
 
                 If IO.File.Exists(ServicePath & "\i68Teams.xlsx") Then
                     LoadTeamsExtraDatafromi68ExcelFile(ServicePath, "i68Teams.xlsx")
@@ -2206,32 +2206,32 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function SetExternalLibraries(NeedFreeImage As Boolean, NeedSlimDX As Boolean)
 
-        Dim CurrentExe As String = ""
+        Dim CurrentLibrary As String = ""
 
         Try
             Select Case Architecture
 
                 Case "32b"
 
-                    ' CurrentExe is set before each copy so that alert 6 names the library whose
+                    ' CurrentLibrary is set before each copy so that alert 6 names the library whose
                     ' copy failed.
-                    CurrentExe = "FreeImage.dll, 32b"
+                    CurrentLibrary = "FreeImage.dll, 32b"
                     If NeedFreeImage Then IO.File.Copy(Application.StartupPath & "\FreeImage.32", Application.StartupPath & "\FreeImage.dll", True)
 
-                    CurrentExe = "SlimDX.dll,  32b"
+                    CurrentLibrary = "SlimDX.dll,  32b"
                     If NeedSlimDX Then IO.File.Copy(Application.StartupPath & "\SlimDX.32", Application.StartupPath & "\SlimDX.dll", True)
 
                 Case "64b"
 
-                    CurrentExe = "FreeImage.dll, 64b"
+                    CurrentLibrary = "FreeImage.dll, 64b"
                     If NeedFreeImage Then IO.File.Copy(Application.StartupPath & "\FreeImage.64", Application.StartupPath & "\FreeImage.dll", True)
 
-                    CurrentExe = "SlimDX.dll, 64b"
+                    CurrentLibrary = "SlimDX.dll, 64b"
                     If NeedSlimDX Then IO.File.Copy(Application.StartupPath & "\SlimDX.64", Application.StartupPath & "\SlimDX.dll", True)
 
             End Select
         Catch ex As Exception
-            ShowAlertMessage(6, CurrentExe)
+            ShowAlertMessage(6, CurrentLibrary)
             Return False
         End Try
 
