@@ -885,9 +885,9 @@ Public Class i68FifaManager
 
             Next
 
-            ' Heads archives and cards0 are listed for every GameVersionFor except 1 and the
-            ' version 11 layout. The value 1 has no enum member.
-            If Not GameVersionFor = 1 And Not GameVersionFor = GameVersions.Fifa11 Then
+            ' Heads archives and cards0 are listed for every GameVersionFor except FifaManager12
+            ' and the version 11 layout.
+            If Not GameVersionFor = GameVersions.FifaManager12 And Not GameVersionFor = GameVersions.Fifa11 Then
 
                 Dim HeadsBigFilesList As New ArrayList
                 HeadsBigFilesList = i68Functions.CreateFolderFilesList(GamePath & "\Game\data\ui\imgassets\heads", ".big")
@@ -978,12 +978,12 @@ Public Class i68FifaManager
                             ' The full name is the last name, a space, then the first name. If
                             ' only the first name is found, FullName starts with a space.
                             idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                            If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                            If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                             Dim idName2 As Integer
 
                             idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                            If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                            If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
 
                         End If
 
@@ -1216,12 +1216,12 @@ Public Class i68FifaManager
                     Dim idName As Integer
 
                     idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                     Dim idName2 As Integer
 
                     idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
                 End If
 
                 Players.Add(oPlayer)
@@ -1470,7 +1470,7 @@ Public Class i68FifaManager
                 Dim Country() As DataRow = teamcountry.Table.Select("teamid='" & oTeam.ID & "'")
                 If Country.Length > 0 Then oTeam.CountryID = Country(0)(1)
 
-                If CStr(CountryFilter) = -1 Or CountryFilter = oTeam.CountryID Then Teams.Add(oTeam)
+                If CountryFilter = -1 Or CountryFilter = oTeam.CountryID Then Teams.Add(oTeam)
 
             Next
 
@@ -1768,7 +1768,7 @@ Public Class i68FifaManager
             For Each CurrentArchive As String In FileList
                 RewriteBHWorker.CurrentArchive = IO.Path.GetFileNameWithoutExtension(CurrentArchive)
                 If IO.File.Exists(CurrentArchive) Then
-                    If Not CStr(Left(IO.Path.GetFileName(CurrentArchive), 4)) = "data" Then
+                    If Not Left(IO.Path.GetFileName(CurrentArchive), 4) = "data" Then
                         RewriteBHWorker.GenerateBHFile()
                     End If
                 End If
@@ -1939,12 +1939,12 @@ Public Class i68FifaManager
                 Dim idName As Integer
 
                 idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                 Dim idName2 As Integer
 
                 idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
 
                 Players.Add(oPlayer)
 
@@ -1996,12 +1996,12 @@ Public Class i68FifaManager
                     Dim idName As Integer
 
                     idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                     Dim idName2 As Integer
 
                     idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
 
                     Players.Add(oPlayer)
 
@@ -2064,12 +2064,12 @@ Public Class i68FifaManager
                     Dim idName As Integer
 
                     idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                     Dim idName2 As Integer
 
                     idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
 
                     Players.Add(oPlayer)
 
@@ -2173,14 +2173,11 @@ Public Class i68FifaManager
                 LoadTeamsExtraDatafromi68ExcelFile(ServicePath, "i68Teams.xlsx")
 
                 Dim ReducedTeamList As New List(Of FifaTeam)
-                Dim oReducedTeam As FifaTeam
 
                 For Each Team As FifaTeam In Teams
 
                     If SelectedCountry.ID = Team.CountryID Then
-                        oReducedTeam = New FifaTeam
-                        oReducedTeam = Team
-                        ReducedTeamList.Add(oReducedTeam)
+                        ReducedTeamList.Add(Team)
                     End If
 
                 Next
