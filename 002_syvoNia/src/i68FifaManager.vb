@@ -213,7 +213,7 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function CreateAssetBigFile(BigFileName As String, StandardFileName As String) As Boolean
 
-        Dim biffile As FifaLibrary11.FifaBigFile = Nothing
+        Dim BigFile As FifaLibrary11.FifaBigFile = Nothing
         Dim ArchivedFile As FifaLibrary11.FifaFile = FifaLibrary11.FifaEnvironment.FifaFat.GetArchivedFile(BigFileName)
 
         If ArchivedFile IsNot Nothing Then
@@ -221,11 +221,11 @@ Public Class i68FifaManager
                 ArchivedFile.Decompress()
             End If
 
-            biffile = New FifaLibrary11.FifaBigFile(ArchivedFile)
+            BigFile = New FifaLibrary11.FifaBigFile(ArchivedFile)
 
             Return True
         ElseIf IO.File.Exists(StandardFileName) Then
-            biffile = New FifaLibrary11.FifaBigFile(StandardFileName)
+            BigFile = New FifaLibrary11.FifaBigFile(StandardFileName)
 
             Return True
         Else
@@ -241,13 +241,13 @@ Public Class i68FifaManager
     ''' example "data3.big"). Returns that name when no exception occurs, even when the archive is
     ''' absent and nothing was removed. Returns Nothing after alert 52 on an exception.
     ''' </summary>
-    Public Function DeleteFileReference(BigFileName As String, FileName As String) As String 'HERE DeleteReference 02
+    Public Function DeleteFileReference(BigFileName As String, FileName As String) As String
 
         Dim FileCurrentArchive As String
 
         Try
 
-            Dim BigFSWorker As New FifaFSWorker 'BIGWORKER1
+            Dim BigFSWorker As New FifaFSWorker
 
             BigFSWorker.ProgramPath = ResourcesPath
             BigFSWorker.FifaPath = GamePath
@@ -282,11 +282,11 @@ Public Class i68FifaManager
     ''' Builds the archive name "data" &amp; BigFileID &amp; ".big" (ID 3 gives "data3.big").
     ''' Returns True unless an exception occurs; a missing archive is not treated as a failure.
     ''' </summary>
-    Public Function DeleteFileReference(BigFileID As Integer, FileName As String) As Boolean 'HERE DeleteReference 01
+    Public Function DeleteFileReference(BigFileID As Integer, FileName As String) As Boolean
 
         Try
 
-            Dim BigFSWorker As New FifaFSWorker 'BIGWORKER1
+            Dim BigFSWorker As New FifaFSWorker
 
             BigFSWorker.ProgramPath = ResourcesPath
             BigFSWorker.FifaPath = GamePath
@@ -441,9 +441,9 @@ Public Class i68FifaManager
     ''' Returns the archive path relative to the Game folder for the first listing that contains
     ''' FileName. Returns Nothing when no listing matches, and also after alert 48 on an exception.
     ''' </summary>
-    Public Function FindFifaFile(FileName As String) As String 'HERE FIND BIG 01
+    Public Function FindFifaFile(FileName As String) As String
 
-        Dim Findtxt As New TXTFile
+        Dim ListingFile As New TXTFile
         Dim FilesList As New ArrayList
         Dim FoundValue As String
 
@@ -455,9 +455,9 @@ Public Class i68FifaManager
 
             For Each SingleTXTFile As String In FilesList
 
-                Findtxt.FullName = SingleTXTFile
+                ListingFile.FullName = SingleTXTFile
 
-                If Findtxt.SearchString(FileName) Then
+                If ListingFile.SearchString(FileName) Then
                     ' The first five characters of the listing name decide where the archive
                     ' lives. "cards" maps to the fixed cards0.big path, "2dhea" maps to the heads
                     ' folder, and anything else maps to the Game folder itself. For example,
@@ -493,9 +493,9 @@ Public Class i68FifaManager
     ''' the highest-numbered one wins. Returns -1 both when nothing matches and on an exception, so
     ''' callers cannot tell the two cases apart.
     ''' </summary>
-    Public Function FindFifaFileDataBigNumber(FileName As String) As Integer 'HERE FIND BIG 0
+    Public Function FindFifaFileDataBigNumber(FileName As String) As Integer
 
-        Dim Findtxt As New TXTFile
+        Dim ListingFile As New TXTFile
 
         FileName = FileName.ToLower.Replace("\", "/")
 
@@ -503,10 +503,10 @@ Public Class i68FifaManager
 
             For n As Integer = LastBigFileID To 0 Step -1
 
-                Findtxt.FullName = ServicePath & "\data" & n.ToString & ".txt"
+                ListingFile.FullName = ServicePath & "\data" & n.ToString & ".txt"
 
-                If IO.File.Exists(Findtxt.FullName) Then
-                    If Findtxt.SearchString(FileName) Then
+                If IO.File.Exists(ListingFile.FullName) Then
+                    If ListingFile.SearchString(FileName) Then
                         Return n
                     End If
                 End If
@@ -530,11 +530,9 @@ Public Class i68FifaManager
     ''' hit is converted to backslashes and cut at the first ";", so "a/b.rx3;rest" becomes
     ''' "a\b.rx3". Returns an empty list when nothing matches and Nothing on an exception.
     ''' </summary>
-    Public Function FindFifaFileFolders(FileName As String) As ArrayList 'HERE GETtextures 01
+    Public Function FindFifaFileFolders(FileName As String) As ArrayList
 
-        Dim WorkBWorker As New FifaFSWorker
-
-        Dim txt As New TXTFile
+        Dim ListingFile As New TXTFile
         Dim BigFolders As New ArrayList
         Dim FileList As ArrayList
         Dim FileFolder As String
@@ -545,12 +543,12 @@ Public Class i68FifaManager
 
             For n As Integer = LastBigFileID To 0 Step -1
 
-                txt.FullName = ServicePath & "\data" & n.ToString & ".txt"
-                If IO.File.Exists(txt.FullName) Then
+                ListingFile.FullName = ServicePath & "\data" & n.ToString & ".txt"
+                If IO.File.Exists(ListingFile.FullName) Then
 
                     FileList = New ArrayList
 
-                    FileList = txt.SearchStringLines(FileName.ToLower)
+                    FileList = ListingFile.SearchStringLines(FileName.ToLower)
 
                     If Not IsNothing(FileList)
                         For Each FilePathAndName As String In FileList
@@ -678,7 +676,7 @@ Public Class i68FifaManager
                 ' The disk search uses GameVersionSearch rather than n, so each pass of the loop
                 ' looks for the requested version's folder name. A hit there sets GameVersionOn to
                 ' GameVersionSearch, not to n.
-                GetGamePathII(GameVersionSearch)
+                SearchGamePathOnDisk(GameVersionSearch)
             End If
 
             '' PROGRAMFILES/DEMO VERSION
@@ -735,7 +733,7 @@ Public Class i68FifaManager
     ''' GameVersionOn. Any exception is swallowed and leaves GamePath as it was, so GetGamePath
     ''' simply moves on.
     ''' </summary>
-    Private Sub GetGamePathII(GameVersionSearch As Integer)
+    Private Sub SearchGamePathOnDisk(GameVersionSearch As Integer)
 
         Dim MainPath As String
 
@@ -863,7 +861,7 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function GetFifaFilesList()
 
-        Dim BigFSWorker As New FifaFSWorker 'BIGWORKER1
+        Dim BigFSWorker As New FifaFSWorker
 
         Try
 
@@ -887,9 +885,9 @@ Public Class i68FifaManager
 
             Next
 
-            ' Heads archives and cards0 are listed for every GameVersionFor except 1 and the
-            ' version 11 layout. The value 1 has no enum member.
-            If Not GameVersionFor = 1 And Not GameVersionFor = GameVersions.Fifa11 Then
+            ' Heads archives and cards0 are listed for every GameVersionFor except FifaManager12
+            ' and the version 11 layout.
+            If Not GameVersionFor = GameVersions.FifaManager12 And Not GameVersionFor = GameVersions.Fifa11 Then
 
                 Dim HeadsBigFilesList As New ArrayList
                 HeadsBigFilesList = i68Functions.CreateFolderFilesList(GamePath & "\Game\data\ui\imgassets\heads", ".big")
@@ -930,7 +928,7 @@ Public Class i68FifaManager
     ''' team, and CountryFilter "-1" means any nationality. Returns False when no player matches,
     ''' exactly as on an error.
     ''' </summary>
-    Public Function GetPlayersSelection(QueryFilter As String, CountryFilter As String, TeamFilter As Integer, snFullNames As Boolean) As Boolean
+    Public Function GetPlayersSelection(QueryFilter As String, CountryFilter As String, TeamFilter As Integer, WithFullNames As Boolean) As Boolean
 
         Dim oPlayer As FifaPlayer
 
@@ -973,19 +971,19 @@ Public Class i68FifaManager
 
                     If CountryFilter = -1 Or CountryFilter = DBPlayer(FieldNames.Players_Nationality) Then
 
-                        If snFullNames Then
+                        If WithFullNames Then
 
                             Dim idName As Integer
 
                             ' The full name is the last name, a space, then the first name. If
                             ' only the first name is found, FullName starts with a space.
                             idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                            If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                            If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                             Dim idName2 As Integer
 
                             idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                            If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                            If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
 
                         End If
 
@@ -1074,21 +1072,21 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function LoadKitCollectionfromDBTable() As Boolean
 
-        Dim DBNationsTable As DataRowCollection
-        Dim TeamKit As FifaTeam
+        Dim DBKitsTable As DataRowCollection
+        Dim Team As FifaTeam
 
         Try
 
-            DBNationsTable = Database.Tables(TableNames11.TeamKits).Rows
+            DBKitsTable = Database.Tables(TableNames11.TeamKits).Rows
 
-            For Each Row As DataRow In DBNationsTable
-                For Each TeamKit In Teams
-                    If TeamKit.ID = Row(22) Then
+            For Each Row As DataRow In DBKitsTable
+                For Each Team In Teams
+                    If Team.ID = Row(22) Then
 
                         ' Row(22) is compared with the team ID and Row(1) is used as the bit
                         ' position. Both are fixed positions in the table at
                         ' TableNames11.TeamKits.
-                        TeamKit.KitsCollection += 2 ^ (Row(1))
+                        Team.KitsCollection += 2 ^ (Row(1))
 
                     End If
                 Next
@@ -1116,8 +1114,8 @@ Public Class i68FifaManager
     Public Function LoadKitCollectionfromEAExportedTable(Path As String) As Boolean
 
         Dim teamkitsfile As TXTFile
-        Dim DBNationsTable As DataRowCollection
-        Dim TeamKit As FifaTeam
+        Dim DBKitsTable As DataRowCollection
+        Dim Team As FifaTeam
 
         Try
 
@@ -1128,13 +1126,13 @@ Public Class i68FifaManager
             teamkitsfile.EncodingSet = "unicode"
             teamkitsfile.LoadTable()
 
-            DBNationsTable = teamkitsfile.Table.Rows
+            DBKitsTable = teamkitsfile.Table.Rows
 
-            For Each Row As DataRow In DBNationsTable
-                For Each TeamKit In Teams
-                    If TeamKit.ID = Row(22) Then
+            For Each Row As DataRow In DBKitsTable
+                For Each Team In Teams
+                    If Team.ID = Row(22) Then
 
-                        TeamKit.KitsCollection += 2 ^ (Row(1))
+                        Team.KitsCollection += 2 ^ (Row(1))
 
                     End If
                 Next
@@ -1191,10 +1189,10 @@ Public Class i68FifaManager
     End Function
 
     ''' <summary>
-    ''' Loads every current player with no filter. Names are resolved only when snFullNames is set;
+    ''' Loads every current player with no filter. Names are resolved only when WithFullNames is set;
     ''' otherwise FullName stays unset.
     ''' </summary>
-    Public Function LoadPlayerListfromDBTable(snFullNames As Boolean) As Boolean
+    Public Function LoadPlayerListfromDBTable(WithFullNames As Boolean) As Boolean
 
         Dim oPlayer As FifaPlayer
 
@@ -1213,17 +1211,17 @@ Public Class i68FifaManager
                 oPlayer = New FifaPlayer
                 oPlayer.ID = DBPlayer(FieldNames.Players_PlayerID)
 
-                If snFullNames Then
+                If WithFullNames Then
 
                     Dim idName As Integer
 
                     idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                     Dim idName2 As Integer
 
                     idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
                 End If
 
                 Players.Add(oPlayer)
@@ -1374,7 +1372,7 @@ Public Class i68FifaManager
     ''' the optional i68Teams.xlsx overlay replaces them. A missing overlay file is skipped without
     ''' notice, and the overlay's own result is ignored.
     ''' </summary>
-    Public Function LoadTeamListfromDBTable(sni68Data As Boolean) As Boolean
+    Public Function LoadTeamListfromDBTable(Withi68Data As Boolean) As Boolean
 
         Dim oTeam As FifaTeam
 
@@ -1399,7 +1397,7 @@ Public Class i68FifaManager
 
             Next
 
-            If sni68Data Then
+            If Withi68Data Then
                 If IO.File.Exists(ServicePath & "\i68Teams.xlsx") Then
                     LoadTeamsExtraDatafromi68ExcelFile(ServicePath, "i68Teams.xlsx")
                 End If
@@ -1472,7 +1470,7 @@ Public Class i68FifaManager
                 Dim Country() As DataRow = teamcountry.Table.Select("teamid='" & oTeam.ID & "'")
                 If Country.Length > 0 Then oTeam.CountryID = Country(0)(1)
 
-                If CStr(CountryFilter) = -1 Or CountryFilter = oTeam.CountryID Then Teams.Add(oTeam)
+                If CountryFilter = -1 Or CountryFilter = oTeam.CountryID Then Teams.Add(oTeam)
 
             Next
 
@@ -1770,7 +1768,7 @@ Public Class i68FifaManager
             For Each CurrentArchive As String In FileList
                 RewriteBHWorker.CurrentArchive = IO.Path.GetFileNameWithoutExtension(CurrentArchive)
                 If IO.File.Exists(CurrentArchive) Then
-                    If Not CStr(Left(IO.Path.GetFileName(CurrentArchive), 4)) = "data" Then
+                    If Not Left(IO.Path.GetFileName(CurrentArchive), 4) = "data" Then
                         RewriteBHWorker.GenerateBHFile()
                     End If
                 End If
@@ -1941,12 +1939,12 @@ Public Class i68FifaManager
                 Dim idName As Integer
 
                 idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                 Dim idName2 As Integer
 
                 idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
 
                 Players.Add(oPlayer)
 
@@ -1998,12 +1996,12 @@ Public Class i68FifaManager
                     Dim idName As Integer
 
                     idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                     Dim idName2 As Integer
 
                     idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
 
                     Players.Add(oPlayer)
 
@@ -2066,12 +2064,12 @@ Public Class i68FifaManager
                     Dim idName As Integer
 
                     idName = DBNamesTable.Find(DBPlayer(FieldNames.Players_LastNameID))
-                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(0)
+                    If idName >= 0 Then oPlayer.FullName = DBNamesTable(idName)(FieldNames.PlayerNames_Name)
 
                     Dim idName2 As Integer
 
                     idName2 = DBNamesTable.Find(DBPlayer(FieldNames.Players_FirstNameID))
-                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(0)
+                    If idName2 >= 0 Then oPlayer.FullName = oPlayer.FullName & " " & DBNamesTable(idName2)(FieldNames.PlayerNames_Name)
 
                     Players.Add(oPlayer)
 
@@ -2095,9 +2093,9 @@ Public Class i68FifaManager
 
     ''' <summary>
     ''' Same as LoadTeamListfromDBTable but with a RowFilter. The xlsx overlay runs only when
-    ''' sni68Data is set.
+    ''' Withi68Data is set.
     ''' </summary>
-    Public Function SelectTeams(QueryFilter As String, sni68Data As Boolean) As Boolean
+    Public Function SelectTeams(QueryFilter As String, Withi68Data As Boolean) As Boolean
 
         Dim oTeam As FifaTeam
 
@@ -2122,7 +2120,7 @@ Public Class i68FifaManager
 
             Next
 
-            If sni68Data Then
+            If Withi68Data Then
 
                 If IO.File.Exists(ServicePath & "\i68Teams.xlsx") Then
                     LoadTeamsExtraDatafromi68ExcelFile(ServicePath, "i68Teams.xlsx")
@@ -2175,14 +2173,11 @@ Public Class i68FifaManager
                 LoadTeamsExtraDatafromi68ExcelFile(ServicePath, "i68Teams.xlsx")
 
                 Dim ReducedTeamList As New List(Of FifaTeam)
-                Dim oReducedTeam As FifaTeam
 
                 For Each Team As FifaTeam In Teams
 
                     If SelectedCountry.ID = Team.CountryID Then
-                        oReducedTeam = New FifaTeam
-                        oReducedTeam = Team
-                        ReducedTeamList.Add(oReducedTeam)
+                        ReducedTeamList.Add(Team)
                     End If
 
                 Next
@@ -2208,32 +2203,32 @@ Public Class i68FifaManager
     ''' </summary>
     Public Function SetExternalLibraries(NeedFreeImage As Boolean, NeedSlimDX As Boolean)
 
-        Dim CurrentExe As String = ""
+        Dim CurrentLibrary As String = ""
 
         Try
             Select Case Architecture
 
                 Case "32b"
 
-                    ' CurrentExe is set before each copy so that alert 6 names the library whose
+                    ' CurrentLibrary is set before each copy so that alert 6 names the library whose
                     ' copy failed.
-                    CurrentExe = "FreeImage.dll, 32b"
+                    CurrentLibrary = "FreeImage.dll, 32b"
                     If NeedFreeImage Then IO.File.Copy(Application.StartupPath & "\FreeImage.32", Application.StartupPath & "\FreeImage.dll", True)
 
-                    CurrentExe = "SlimDX.dll,  32b"
+                    CurrentLibrary = "SlimDX.dll,  32b"
                     If NeedSlimDX Then IO.File.Copy(Application.StartupPath & "\SlimDX.32", Application.StartupPath & "\SlimDX.dll", True)
 
                 Case "64b"
 
-                    CurrentExe = "FreeImage.dll, 64b"
+                    CurrentLibrary = "FreeImage.dll, 64b"
                     If NeedFreeImage Then IO.File.Copy(Application.StartupPath & "\FreeImage.64", Application.StartupPath & "\FreeImage.dll", True)
 
-                    CurrentExe = "SlimDX.dll, 64b"
+                    CurrentLibrary = "SlimDX.dll, 64b"
                     If NeedSlimDX Then IO.File.Copy(Application.StartupPath & "\SlimDX.64", Application.StartupPath & "\SlimDX.dll", True)
 
             End Select
         Catch ex As Exception
-            ShowAlertMessage(6, CurrentExe)
+            ShowAlertMessage(6, CurrentLibrary)
             Return False
         End Try
 
