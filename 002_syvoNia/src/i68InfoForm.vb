@@ -33,9 +33,7 @@ Public Class i68InfoForm
         Set(ByVal value As Point)
             ' The bevel box sits 10,10 inside the form, and each viewer sits 4,5 inside the box.
             MyBase.Location = value
-            Dim Loc As New Point
-            Loc.X = 10 : Loc.Y = 10
-            bbox.Location = Loc
+            bbox.Location = New Point(10, 10)
 
             Dim Offset As Point
             Offset.X = 4 : Offset.Y = 5
@@ -52,18 +50,18 @@ Public Class i68InfoForm
         End Get
         Set(ByVal value As Size)
             MyBase.Size = value
-            Dim Siz As Size
+            Dim InnerSize As Size
             ' With the 600 x 400 size from CustomizeLayout, the box becomes 576 x 376 and the
             ' viewers 568 x 367.
-            Siz = value
+            InnerSize = value
             '------------------------------
-            Siz.Height -= 24 : Siz.Width -= 24
-            bbox.Size = Siz
+            InnerSize.Height -= 24 : InnerSize.Width -= 24
+            bbox.Size = InnerSize
             '--------------------------------
-            Siz.Width -= 8 : Siz.Height -= 9
-            Textbox.Size = Siz
-            webbox.Size = Siz
-            picbox.Size = Siz
+            InnerSize.Width -= 8 : InnerSize.Height -= 9
+            Textbox.Size = InnerSize
+            webbox.Size = InnerSize
+            picbox.Size = InnerSize
         End Set
     End Property
 
