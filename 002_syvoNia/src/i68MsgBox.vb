@@ -369,8 +369,6 @@ Public Class i68MsgBox
     End Sub
 
     Private Sub DrawArea(ByVal g As Graphics, ByVal rectangle As Rectangle)
-        Dim t As Rectangle
-        t = rectangle
         ' LinearGradientBrush throws on a zero width or height, so an empty client area is widened
         ' to one pixel.
         If rectangle.Width = 0 Then
@@ -396,8 +394,7 @@ Public Class i68MsgBox
             rectangle.Height += 1
         End If
         ' Reading Handle creates the window handle if it does not exist yet.
-        Dim ptr As IntPtr = MyBase.Handle
-        g = Graphics.FromHwnd(ptr)
+        g = Graphics.FromHwnd(MyBase.Handle)
         Dim e As New PaintEventArgs(g, rectangle)
         ' Top and left edges are light and right and bottom edges are dark. The Single size is
         ' rounded to whole pixels.
@@ -416,10 +413,10 @@ Public Class i68MsgBox
 
         ' In each group of three the colours run green, yellow, red by severity.
         Select Case style
-            Case 0 To 3
-                If style = 0 Then MasterColor = colorGreen
-                If style = 1 Then MasterColor = colorYellow
-                If style = 2 Or style = 3 Then MasterColor = colorRed
+            Case DialogStyle.Information To DialogStyle.BlockingError
+                If style = DialogStyle.Information Then MasterColor = colorGreen
+                If style = DialogStyle.Alert Then MasterColor = colorYellow
+                If style = DialogStyle.Exception Or style = DialogStyle.BlockingError Then MasterColor = colorRed
 
                 With OkButton
                     ' Example: Height 220 gives Top 143 (0.65 of 220); Width 400 gives an 80 wide
@@ -430,10 +427,10 @@ Public Class i68MsgBox
                 End With
 
 
-            Case 4 To 6
-                If style = 4 Then MasterColor = colorGreen
-                If style = 5 Then MasterColor = colorYellow
-                If style = 6 Then MasterColor = colorRed
+            Case DialogStyle.QuestionYN To DialogStyle.ExceptionYN
+                If style = DialogStyle.QuestionYN Then MasterColor = colorGreen
+                If style = DialogStyle.ConflictYN Then MasterColor = colorYellow
+                If style = DialogStyle.ExceptionYN Then MasterColor = colorRed
 
                 With YesButton
                     .Top = Me.Height * TopPaddingPercentValue
@@ -448,10 +445,10 @@ Public Class i68MsgBox
                 End With
 
             'When there is 3 buttons
-            Case 7 To 9
-                If style = 7 Then MasterColor = colorGreen
-                If style = 8 Then MasterColor = colorYellow
-                If style = 9 Then MasterColor = colorRed
+            Case DialogStyle.QuestionYNC To DialogStyle.ExceptionYNC
+                If style = DialogStyle.QuestionYNC Then MasterColor = colorGreen
+                If style = DialogStyle.ConflictYNC Then MasterColor = colorYellow
+                If style = DialogStyle.ExceptionYNC Then MasterColor = colorRed
 
                 With YesButton
                     .Top = Me.Height * TopPaddingPercentValue
@@ -473,7 +470,7 @@ Public Class i68MsgBox
                     .Left = CInt((Me.Width / 10) * 7)
                 End With
 
-            Case 10
+            Case DialogStyle.GenericInput
                 MasterColor = colorBlue
                 TopPaddingPercentValue = 0.7   ' used for larger textboxes to fit in the space below the lblMessage
 
@@ -495,7 +492,7 @@ Public Class i68MsgBox
                     .Left = CInt((Me.Width / 5) * 2)
                 End With
 
-            Case 11
+            Case DialogStyle.RangeInput
                 MasterColor = colorBlue
                 TopPaddingPercentValue = 0.7   ' used for larger textboxes to fit in the space below the lblMessage
 
