@@ -129,7 +129,7 @@ Public Class i68SearchControl
             Return False
         End If
 
-        Dim foundothers As Boolean = False
+        Dim foundfirst As Boolean = False
         Dim startindex As Integer = ItemFoundIndex
         ItemFoundIndex = -1
         OtherItemFound = False
@@ -137,8 +137,8 @@ Public Class i68SearchControl
         For i = startindex To SearchingList.Items.Count - 1
             searchstring = SearchingList.Items(i).ToString.ToLower
             If tosearchstring = searchstring OrElse searchstring.IndexOf(tosearchstring) >= 0 Then
-                If foundothers = False Then
-                    foundothers = True
+                If foundfirst = False Then
+                    foundfirst = True
                     ItemFoundIndex = i
                 Else
                     OtherItemFound = True
