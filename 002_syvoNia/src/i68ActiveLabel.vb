@@ -25,7 +25,7 @@ Public Class i68ActiveLabel
 
     End Property
 
-    Private StoredlBackcolor As Color
+    Private StoredBackColor As Color
     Private StoredForeColor As Color
 
 #End Region
@@ -43,7 +43,7 @@ Public Class i68ActiveLabel
         HoverBackcolor = Color.Black
         ' Initialize the values that will be used to restore the colors.
         StoredForeColor = Me.ForeColor
-        StoredlBackcolor = Me.BackColor
+        StoredBackColor = Me.BackColor
     End Sub
 
 #End Region
@@ -57,7 +57,7 @@ Public Class i68ActiveLabel
             ' Colors are captured on every hover, so colors changed after construction are the
             ' ones restored on leave.
             If StoredForeColor <> Me.ForeColor Then StoredForeColor = Me.ForeColor
-            If StoredlBackcolor <> Me.BackColor Then StoredlBackcolor = Me.BackColor
+            If StoredBackColor <> Me.BackColor Then StoredBackColor = Me.BackColor
             Me.ForeColor = HoverForeColor
             Me.BackColor = HoverBackcolor
             Me.Invalidate()
@@ -69,7 +69,7 @@ Public Class i68ActiveLabel
         MyBase.OnMouseLeave(e)
         If Me.IsMouseActive Then
             Me.ForeColor = StoredForeColor
-            Me.BackColor = StoredlBackcolor
+            Me.BackColor = StoredBackColor
             Me.Invalidate()
         End If
     End Sub
