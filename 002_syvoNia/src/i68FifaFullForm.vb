@@ -83,7 +83,7 @@ Public Class i68FifaFullForm
 
     End Sub
     'Minimizzo l'applicazione
-    Private Sub btnMinimize_Click_1(sender As Object, e As EventArgs) Handles btnMinimize.Click
+    Private Sub btnMinimize_Click(sender As Object, e As EventArgs) Handles btnMinimize.Click
         Me.WindowState = FormWindowState.Minimized
     End Sub
 
