@@ -32,10 +32,10 @@ Public Class i68FifaCompactForm
         If CanCloseProgram Then
             'The Form must be closed by thread because the Exit button was clicked
             'within an event of the thread of its own
-            Dim threadFunction As New System.Threading.Thread(AddressOf ExitApplication)
+            Dim ExitThread As New System.Threading.Thread(AddressOf ExitApplication)
             ' A foreground thread keeps the process alive until ExitApplication has finished.
-            threadFunction.IsBackground = False
-            threadFunction.Start()
+            ExitThread.IsBackground = False
+            ExitThread.Start()
         End If
 
     End Sub
