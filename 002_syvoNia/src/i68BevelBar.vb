@@ -248,12 +248,12 @@ Public Class i68BevelBar
         IsAutoIncrementEnabled = False
         Try
             StepMaximum = Maximum
-            Dim um As Integer = Me.Value
-            Dim i As Integer = um
+            Dim StartValue As Integer = Me.Value
+            Dim i As Integer = StartValue
             ' Fast fill without pauses. From Value 40 with Maximum 100, values 40 to 97 are set at
             ' once, i ends at 98, and 98 to 100 take 100 ms each.
-            If um < (Maximum - 3) Then
-                For i = um To (Maximum - 3)
+            If StartValue < (Maximum - 3) Then
+                For i = StartValue To (Maximum - 3)
                     Value = i
                     Me.Refresh()
                 Next
@@ -278,10 +278,10 @@ Public Class i68BevelBar
         IsAutoIncrementEnabled = True
         ' The bar starts at the step floor, where IncrementValue steps it up.
         Value = StepMinimum
-        Dim m As New Threading.Thread(AddressOf IncrementValue)
+        Dim IncrementThread As New Threading.Thread(AddressOf IncrementValue)
         ' A background thread does not keep the process alive on exit.
-        m.IsBackground = True
-        m.Start()
+        IncrementThread.IsBackground = True
+        IncrementThread.Start()
     End Sub
 
     ''' <summary>
