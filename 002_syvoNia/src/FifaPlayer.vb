@@ -34,14 +34,14 @@ Public Class FifaPlayer
 
     Public Function GetCountryData() As Boolean
         Try
-            Dim DBCountryTable As New DataView(i68FifaManager.Database.Tables(29))
+            Dim DBCountryTable As New DataView(i68FifaManager.Database.Tables(i68FifaManager.TableNames.Nations))
             DBCountryTable.RowFilter = "nationid=" & CountryID
             DBCountryTable.RowStateFilter = DataViewRowState.CurrentRows
             ' If no nation row matches, Nationality and NationalTeamID keep their earlier values
             ' and the function still returns True.
             If DBCountryTable.Count > 0 Then
-                Nationality = DBCountryTable(0)(0) ' p12ver
-                NationalTeamID = DBCountryTable(0)(5) ' p12ver
+                Nationality = DBCountryTable(0)(i68FifaManager.FieldNames.Nations_NationName)
+                NationalTeamID = DBCountryTable(0)(i68FifaManager.FieldNames.Nations_TeamID)
                 If NationalTeamID = 3145 Then NationalTeamID = 105035
             End If
 
@@ -53,7 +53,7 @@ Public Class FifaPlayer
     End Function
     Public Function GetNames() As Boolean
         Try
-            Dim DBNamesTable As New DataView(i68FifaManager.Database.Tables(24))
+            Dim DBNamesTable As New DataView(i68FifaManager.Database.Tables(i68FifaManager.TableNames.PlayerNames))
             ' Every match is tested against all four IDs below. Rows that do not match leave that
             ' name unchanged.
             DBNamesTable.RowFilter = "nameid = '" & LastNameID & "' OR nameid = '" & FirstNameID & "' OR nameid = '" & JerseyNameID & "' OR commonid = '" & CommonNameID & "'"
@@ -83,7 +83,7 @@ Public Class FifaPlayer
     End Function
     Public Function GetTeamLinks() As Boolean
         Try
-            Dim DBLinkTable As New DataView(i68FifaManager.Database.Tables(16))
+            Dim DBLinkTable As New DataView(i68FifaManager.Database.Tables(i68FifaManager.TableNames.PlayerLinks))
             DBLinkTable.RowFilter = "playerid = '" & ID & "'"
             DBLinkTable.Sort = "artificialkey"
             DBLinkTable.RowStateFilter = DataViewRowState.CurrentRows
@@ -121,45 +121,45 @@ Public Class FifaPlayer
 
     Public Sub Load()
         Dim PlayerTableFilter As String = "playerid=" & ID.ToString
-        Dim PlayersRows() As DataRow = i68FifaManager.Database.Tables(23).Select(PlayerTableFilter)
+        Dim PlayersRows() As DataRow = i68FifaManager.Database.Tables(i68FifaManager.TableNames.Players).Select(PlayerTableFilter)
         Dim PlayersRowIndex As Integer
         ' With no matching player row, nothing is loaded and no error is raised.
         If PlayersRows.Length > 0 Then
-            PlayersRowIndex = i68FifaManager.Database.Tables(23).Rows.IndexOf(PlayersRows(0))
-            FirstNameID = i68FifaManager.Database.Tables(23).Rows(PlayersRowIndex).Item(37)  ' p12ver
-            LastNameID = i68FifaManager.Database.Tables(23).Rows(PlayersRowIndex).Item(53) ' p12ver
-            JerseyNameID = i68FifaManager.Database.Tables(23).Rows(PlayersRowIndex).Item(91) ' p12ver
-            CommonNameID = i68FifaManager.Database.Tables(23).Rows(PlayersRowIndex).Item(93) ' p12ver
+            PlayersRowIndex = i68FifaManager.Database.Tables(i68FifaManager.TableNames.Players).Rows.IndexOf(PlayersRows(0))
+            FirstNameID = i68FifaManager.Database.Tables(i68FifaManager.TableNames.Players).Rows(PlayersRowIndex).Item(i68FifaManager.FieldNames.Players_FirstNameID)
+            LastNameID = i68FifaManager.Database.Tables(i68FifaManager.TableNames.Players).Rows(PlayersRowIndex).Item(i68FifaManager.FieldNames.Players_LastNameID)
+            JerseyNameID = i68FifaManager.Database.Tables(i68FifaManager.TableNames.Players).Rows(PlayersRowIndex).Item(i68FifaManager.FieldNames.Players_JerseyNameID)
+            CommonNameID = i68FifaManager.Database.Tables(i68FifaManager.TableNames.Players).Rows(PlayersRowIndex).Item(i68FifaManager.FieldNames.Players_CommonNameID)
             ' The name IDs must be set before GetNames runs, because its filter uses them.
             Me.GetNames()
-            Birthdate = ConvertGregorianCountertoDate(i68FifaManager.Database.Tables(23).Rows(PlayersRowIndex).Item(0)) ' p12ver
-            CountryID = i68FifaManager.Database.Tables(23).Rows(PlayersRowIndex).Item(74) ' p12ver
+            Birthdate = ConvertGregorianCountertoDate(i68FifaManager.Database.Tables(i68FifaManager.TableNames.Players).Rows(PlayersRowIndex).Item(i68FifaManager.FieldNames.Players_Birthdate))
+            CountryID = i68FifaManager.Database.Tables(i68FifaManager.TableNames.Players).Rows(PlayersRowIndex).Item(i68FifaManager.FieldNames.Players_Nationality)
             ' CountryID must be set before this call, since it drives the nation lookup.
             Me.GetCountryData()
-            PreferredPosition1 = i68FifaManager.Database.Tables(23).Rows(PlayersRowIndex).Item(43) ' p12ver
+            PreferredPosition1 = i68FifaManager.Database.Tables(i68FifaManager.TableNames.Players).Rows(PlayersRowIndex).Item(i68FifaManager.FieldNames.Players_PreferredPosition1)
 
         End If
     End Sub
     Public Sub UpdateData()
         Dim PlayerEditableTableFilter As String = "playerid=" & Me.ID.ToString
-        Dim PlayersEditableRows() As DataRow = i68FifaManager.Database.Tables(14).Select(PlayerEditableTableFilter) ' p12verp12ver
+        Dim PlayersEditableRows() As DataRow = i68FifaManager.Database.Tables(i68FifaManager.TableNames11.Players).Select(PlayerEditableTableFilter)
         Dim PlayersEditableRowIndex As Integer
         ' With no matching row, nothing is written.
         If PlayersEditableRows.Length > 0 Then
-            PlayersEditableRowIndex = i68FifaManager.Database.Tables(14).Rows.IndexOf(PlayersEditableRows(0))
+            PlayersEditableRowIndex = i68FifaManager.Database.Tables(i68FifaManager.TableNames11.Players).Rows.IndexOf(PlayersEditableRows(0))
 
-            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(35) = Me.FirstNameID ' p12verp12ver
-            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(50) = Me.LastNameID ' p12verp12ver
-            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(87) = Me.JerseyNameID ' p12verp12ver
-            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(89) = Me.CommonNameID ' p12verp12ver
-            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(69) = Me.CountryID ' p12verp12ver
+            i68FifaManager.Database.Tables(i68FifaManager.TableNames11.Players).Rows(PlayersEditableRowIndex).Item(i68FifaManager.FieldNames11.Players_FirstNameID) = Me.FirstNameID
+            i68FifaManager.Database.Tables(i68FifaManager.TableNames11.Players).Rows(PlayersEditableRowIndex).Item(i68FifaManager.FieldNames11.Players_LastNameID) = Me.LastNameID
+            i68FifaManager.Database.Tables(i68FifaManager.TableNames11.Players).Rows(PlayersEditableRowIndex).Item(i68FifaManager.FieldNames11.Players_JerseyNameID) = Me.JerseyNameID
+            i68FifaManager.Database.Tables(i68FifaManager.TableNames11.Players).Rows(PlayersEditableRowIndex).Item(i68FifaManager.FieldNames11.Players_CommonNameID) = Me.CommonNameID
+            i68FifaManager.Database.Tables(i68FifaManager.TableNames11.Players).Rows(PlayersEditableRowIndex).Item(i68FifaManager.FieldNames11.Players_Nationality) = Me.CountryID
             ' The column holds the day counter that Load converted to Birthdate.
-            i68FifaManager.Database.Tables(14).Rows(PlayersEditableRowIndex).Item(0) = DateDiff(DateInterval.Day, ConvertGregorianCountertoDate(0), Me.Birthdate) ' p12verp12ver
+            i68FifaManager.Database.Tables(i68FifaManager.TableNames11.Players).Rows(PlayersEditableRowIndex).Item(i68FifaManager.FieldNames11.Players_Birthdate) = DateDiff(DateInterval.Day, ConvertGregorianCountertoDate(0), Me.Birthdate)
         End If
     End Sub
     Public Function UpdateTeamLinks() As Boolean
         Try
-            Dim DBLinkTable As New DataView(i68FifaManager.Database.Tables(20))
+            Dim DBLinkTable As New DataView(i68FifaManager.Database.Tables(i68FifaManager.TableNames11.PlayerLinks))
             DBLinkTable.RowFilter = "playerid = '" & ID & "'"
             DBLinkTable.Sort = "artificialkey"
             DBLinkTable.RowStateFilter = DataViewRowState.CurrentRows
