@@ -285,25 +285,22 @@ Public Class Regenerator
         ' One Try covers every key. The first read or conversion that fails skips all keys after
         ' it; keys read before it keep their new values.
         Try
-            Dim temp1 As String
-            Dim temp2 As String
-            Dim temp3 As String
+            Dim defaultPath As String
             With i68WizardINI
                 ' Imposta le impostazioni relative al programma.
                 .SectionName = "Settings"
                 .KeyName = "DefaultLanguage"
-                temp1 = .ReadKey()
                 ' Imposta la lingua di default di visualizzazione del programma.
-                CurrentLanguage = Val(temp1)
+                CurrentLanguage = Val(.ReadKey())
 
                 .KeyName = "DefaultPath"
-                temp2 = .ReadKey()
+                defaultPath = .ReadKey()
 
                 ' "None" and a folder that no longer exists both leave GamePath as Nothing.
-                If temp2 <> "None" Then
+                If defaultPath <> "None" Then
                     ' Imposta il percorso di default dei file da manipolare.
-                    If System.IO.Directory.Exists(temp2) = True Then
-                        Manager.GamePath = temp2
+                    If System.IO.Directory.Exists(defaultPath) = True Then
+                        Manager.GamePath = defaultPath
                     Else
                         Manager.GamePath = Nothing
                     End If
@@ -312,8 +309,7 @@ Public Class Regenerator
                 End If
 
                 .KeyName = "GameVersion"
-                temp3 = .ReadKey() ' imposta il valore di compatibilità da utilizzare con il gioco.
-                Manager.GameVersionOn = temp3
+                Manager.GameVersionOn = .ReadKey() ' imposta il valore di compatibilità da utilizzare con il gioco.
 
                 ' Key order: Big0 to Big7 go to indexes 0 to 7, Specials to 8, 2dHeads to 9 and
                 ' Cards to 10. This must match ScriviFileInizializzazione and the cb0 to cb10
