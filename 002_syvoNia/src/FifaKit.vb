@@ -70,7 +70,7 @@ Public Class FifaKit
         ''' <summary>
         ''' Reads four consecutive 32-bit values starting at Offset. For ShirtCrest (&amp;H3E0) they
         ''' come from &amp;H3E0, &amp;H3E4, &amp;H3E8 and &amp;H3EC. Each passes through
-        ''' SwapEndiannes32 before BitConverter turns it into an Integer.
+        ''' SwapEndianness32 before BitConverter turns it into an Integer.
         ''' </summary>
         Public Function ReadData(ByVal RX3Stream As IO.MemoryStream) As Integer()
             Dim Values(3) As Integer
@@ -79,7 +79,7 @@ Public Class FifaKit
             RX3Stream.Seek(Offset, IO.SeekOrigin.Begin)
             For i As Integer = 0 To 3 Step 1
                 RX3Stream.Read(byteList, 0, 4)
-                byteList = SwapEndiannes32(byteList)
+                byteList = SwapEndianness32(byteList)
                 Values(i) = BitConverter.ToInt32(byteList, 0)
             Next
 
@@ -114,7 +114,7 @@ Public Class FifaKit
             For i As Integer = 0 To 3 Step 1
 
                 byteList = BitConverter.GetBytes(Values(i))
-                byteList = SwapEndiannes32(byteList)
+                byteList = SwapEndianness32(byteList)
                 RX3Stream.Write(byteList, 0, 4)
 
             Next

@@ -174,7 +174,7 @@ Public Module i68Functions
     ''' <summary>
     ''' Reverses the byte order of a 4-byte value (big-endian file data to an Integer and back).
     ''' </summary>
-    Public Function SwapEndiannes32(ByVal Bytes As Byte()) As Byte()
+    Public Function SwapEndianness32(ByVal Bytes As Byte()) As Byte()
         Return New Byte() {Bytes(3), Bytes(2), Bytes(1), Bytes(0)}
     End Function
 
