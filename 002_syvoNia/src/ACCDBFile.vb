@@ -1,7 +1,6 @@
 Imports System.Data.OleDb
 
 Public Class ACCDBFile
-    Dim dsAccess As New DataSet
     Public Property FileName As String
     Public Property Path As String
     Public Property FullName As String

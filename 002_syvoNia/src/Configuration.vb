@@ -243,7 +243,7 @@ Public Class FifaTeam
     Public Function SetLargeLogo(ByVal lbitmap As Bitmap) As Boolean
         Try
             Dim Team As New FifaLibrary11.Team(Me.ID)
-            Team.SetLargeLogo(CType(lbitmap, Bitmap))
+            Team.SetLargeLogo(lbitmap)
         Catch ex As Exception
             Return False
         End Try
@@ -253,7 +253,7 @@ Public Class FifaTeam
     Public Function SetSmallLogo(ByVal sbitmap As Bitmap) As Boolean
         Try
             Dim Team As New FifaLibrary11.Team(Me.ID)
-            Team.SetSmallLogo(CType(sbitmap, Bitmap))
+            Team.SetSmallLogo(sbitmap)
             System.Threading.Thread.Sleep(80)
         Catch ex As Exception
             Return False

@@ -241,7 +241,6 @@ Public Class FifaKit
     End Function
 
     Public Function LoadRX3Values() As Boolean
-        Dim Values(3) As Integer
 
         Try
             ' Offset must be set before each Load, because ReadData seeks to it. RX3File must
